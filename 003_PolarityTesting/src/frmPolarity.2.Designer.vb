@@ -1,0 +1,56 @@
+Partial Class frmPolarity
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BindingSource1 As BindingSource
+    Friend WithEvents lblMin As Label
+    Friend WithEvents lblMax As Label
+    Friend WithEvents lblClose As Label
+    Friend WithEvents lblSettings As Label
+    Friend WithEvents lblVFL As Label
+    Friend WithEvents lbljgrpol As Label
+    Friend WithEvents lblAbout As Label
+    Friend WithEvents pnlSettings As Panel
+    Friend WithEvents gbDelete As GroupBox
+    Friend WithEvents cmbDelete As ComboBox
+    Friend WithEvents btnDel As Button
+    Friend WithEvents gbMisc As GroupBox
+    Friend WithEvents cbOverwrite As CheckBox
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents btnBrowse As Button
+    Friend WithEvents Label2 As Label
+    Friend WithEvents tbExcelLoc As TextBox
+    Friend WithEvents tb4 As TextBox
+    Friend WithEvents tb5 As TextBox
+    Friend WithEvents tb6 As TextBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents tb7 As TextBox
+    Friend WithEvents btnSupervisor As Button
+    Friend WithEvents gbCom As GroupBox
+    Friend WithEvents btnCustomConfig As Button
+    Friend WithEvents lblMeasure As Label
+    Friend WithEvents cbAuto7 As CheckBox
+    Friend WithEvents cbAuto6 As CheckBox
+    Friend WithEvents cbAuto5 As CheckBox
+    Friend WithEvents cbAuto4 As CheckBox
+    Friend WithEvents pnlVFL As Panel
+    Friend WithEvents pnlMain As Panel
+    Friend WithEvents gbResults As GroupBox
+    Friend WithEvents dgvResult As DataGridView
+    Friend WithEvents txtResult As TextBox
+    Friend WithEvents gbHeaders As GroupBox
+    Friend WithEvents lblCust1 As Label
+    Friend WithEvents tbCust1 As TextBox
+    Friend WithEvents tbCust2 As TextBox
+    Friend WithEvents tbCust3 As TextBox
+    Friend WithEvents lblCust3 As Label
+    Friend WithEvents lblCust2 As Label
+    Friend WithEvents tbCust4 As TextBox
+    Friend WithEvents lblCust4 As Label
+    Friend WithEvents tbCust5 As TextBox
+    Friend WithEvents lblCust5 As Label
+    Friend WithEvents tbCust6 As TextBox
+    Friend WithEvents lblCust6 As Label
+    Friend WithEvents tbCust7 As TextBox
+    Friend WithEvents lblCust7 As Label
+    Friend WithEvents gbTesting As GroupBox
+End Class

@@ -1,0 +1,53 @@
+Partial Class frmPolarity
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label3 As Label
+    Friend WithEvents lblCable As Label
+    Friend WithEvents cmbCable As ComboBox
+    Friend WithEvents btnTest As Button
+    Friend WithEvents Timer1 As Timer
+    Friend WithEvents gbVFL As GroupBox
+    Friend WithEvents Timer2 As Timer
+    Friend WithEvents btnSave As Button
+    Friend WithEvents chkEnableDetail As CheckBox
+    Friend WithEvents gbSuper As GroupBox
+    Friend WithEvents btnUpdatePwd As Button
+    Friend WithEvents cbAuto3 As CheckBox
+    Friend WithEvents cbAuto2 As CheckBox
+    Friend WithEvents cbAuto1 As CheckBox
+    Friend WithEvents tb1 As TextBox
+    Friend WithEvents tb2 As TextBox
+    Friend WithEvents tb3 As TextBox
+    Friend WithEvents flpVFL As FlowLayoutPanel
+    Friend WithEvents cbBeep As CheckBox
+    Friend WithEvents btnEdit As Button
+    Friend WithEvents btnBarcodeConfig As Button
+    Friend WithEvents gbCust As GroupBox
+    Friend WithEvents lbSelectConfig As Label
+    Friend WithEvents cmbHeaderConfig As ComboBox
+    Friend WithEvents chbScanAutoRun As CheckBox
+    Friend WithEvents btnScanMode As Button
+    Friend WithEvents scannerPort As System.IO.Ports.SerialPort
+    Friend WithEvents lblConnectedDevices As Label
+    Friend WithEvents btnConnectionConfig As Button
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents btnTurnOff As Button
+    Friend WithEvents btnSequence As Button
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents btnAddEth As Button
+    Friend WithEvents cbForce1 As CheckBox
+    Friend WithEvents lblStatus As Label
+    Friend WithEvents tbCustomConfigLoc As TextBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents btnBrowseConfig As Button
+    Friend WithEvents detailedSaveFileNote As Label
+    Friend WithEvents PictureBox1 As PictureBox
+    Friend WithEvents chkOrganizeByConfig As CheckBox
+    Friend WithEvents detailedConfigSaveFileNote As Label
+End Class
