@@ -461,7 +461,7 @@ Public Class Excel
         While index > 0
             remainder = (index - 1) Mod 26
             indexString = ChrW(Asc("A") + remainder) + indexString
-            index = Math.Floor((index - remainder) / 26)
+            index = System.Math.Floor((index - remainder) / 26)
         End While
         Return indexString
     End Function
