@@ -585,7 +585,7 @@ Public Class Excel
                     bFound = True
                 Else
                     'Check if we are going up or down
-                    If rCacheRow.RowIndex.Value = y - 1 AndAlso iCachedRowIndex < lCacheRows.Count AndAlso lCacheRows(iCachedRowIndex + 1).RowIndex.Value = y Then
+                    If rCacheRow.RowIndex.Value = y - 1 AndAlso iCachedRowIndex < lCacheRows.Count - 1 AndAlso lCacheRows(iCachedRowIndex + 1).RowIndex.Value = y Then
                         iCachedRowIndex += 1
                         rCacheRow = lCacheRows(iCachedRowIndex)
                         lCacheCells = rCacheRow.Elements(Of Cell).ToList()
@@ -681,7 +681,7 @@ Public Class Excel
                     ' No cell lies to the left, so the new cell becomes the first child of the
                     ' row; InsertAfter with a null reference inserts at the start.
                     workerRow.InsertAfter(workerCell, Nothing)
-                    lCacheCells.Add(workerCell)
+                    lCacheCells.Insert(0, workerCell)
                 End If
             End If
         Else
@@ -735,12 +735,12 @@ Public Class Excel
             cCell.CellValue = New CellValue("")
         Else
             Dim sValue As String = value.ToString
-            If IsNumeric(value) AndAlso Not sValue.Contains(",") Then
+            If IsNumeric(value) AndAlso Not TypeOf value Is Boolean AndAlso Not sValue.Contains(",") Then
                 cCell.DataType = CellValues.Number
                 cCell.CellValue = New CellValue(sValue)
             ElseIf TypeOf value Is Boolean Then
                 cCell.DataType = CellValues.Boolean
-                cCell.CellValue = New CellValue(sValue)
+                cCell.CellValue = New CellValue(If(CBool(value), "1", "0"))
             ElseIf TypeOf value Is String Then
                 cCell.DataType = CellValues.String
                 If Not sValue.Count = 0 Then
@@ -1288,6 +1288,7 @@ Public Class Excel
                 ' equal the number of CellFormat children.
                 match = cellformats.Count.Value
                 cellformats.Append(newcellformatstyle)
+                cellformats.Count = CUInt(match + 1)
                 stylesheet.CellFormats = cellformats
             End If
 
@@ -1379,8 +1380,9 @@ Public Class Excel
             ' Hex gives upper-case digits without leading zeros. Hex(-65536) is "FFFF0000", which
             ' matches what the getter returns, while Hex(255) is just "FF".
             newfillstyle.PatternFill.ForegroundColor.Rgb = Hex(value)
+            newfillstyle.PatternFill.PatternType = PatternValues.Solid
             Dim foundmultiplefill As Boolean = False
-            Dim pre As Integer = -1
+            Dim pre As Integer = 0
             ' When a fill with the same foreground colour is found, pre is its position in Fills.
             ' Fills without a foreground colour still count towards that position. Indexed colours
             ' are converted with convertRGB before comparing.
@@ -1398,6 +1400,10 @@ Public Class Excel
                     pre = pre + 1
                 End If
             Next
+            If Not foundmultiplefill Then
+                stylesheet.Fills.Append(newfillstyle)
+                stylesheet.Fills.Count = CUInt(pre + 1)
+            End If
             ' As in cellFormat, the cell's CellFormat is cloned with only FillId changed, and an
             ' identical existing entry is reused; match is its index.
             Dim newcellformatstyle As CellFormat = CType(cellformatstyle.Clone, CellFormat)
@@ -1415,6 +1421,7 @@ Public Class Excel
             If Not exists Then
                 match = cellformats.Count.Value
                 cellformats.Append(newcellformatstyle)
+                cellformats.Count = CUInt(match + 1)
                 stylesheet.CellFormats = cellformats
             End If
 

@@ -116,6 +116,17 @@ Public Class clsSettings
             Return total
         End Get
     End Property
+    Private _fiberStatus As String() = {}
+    ''' <summary>
+    ''' PASS or FAIL for each fibre of the last test, with a slot for every channel of the
+    ''' connected units.
+    ''' </summary>
+    Friend ReadOnly Property fiberStatus As String()
+        Get
+            If _fiberStatus.Length <> TotalChannels Then ReDim _fiberStatus(TotalChannels - 1)
+            Return _fiberStatus
+        End Get
+    End Property
     Public Property DeviceList As List(Of PolarityTesting.Device)
         Get
             Return _devices
@@ -136,7 +147,7 @@ Public Class clsSettings
     ''' <summary>
     ''' Reads and writes field names of the active configuration only.
     ''' </summary>
-    Default Friend Property HeaderName(index As Integer) As String
+    Default Friend Property headerItems(index As Integer) As String
         Get
             Return _activeHeaderConfig(index).name
         End Get

@@ -40,7 +40,7 @@ Partial Public Class frmPolarity
                 CType(labels(x), Label).Visible = True
                 CType(labels(x), Label).Enabled = True
 
-                CType(labels(x), Label).Text = gSettings.columnHeaders.Item(x)
+                CType(labels(x), Label).Text = gSettings.headerItems(x)
 
                 x += 1
             Else
@@ -416,6 +416,24 @@ Partial Public Class frmPolarity
 
         DetermineIndexOfUnit = -1
     End Function
+
+    ''' <summary>
+    ''' Stacked test: the unit that owns the laser lights it once, then each unit writes into its
+    ''' own slot the unit-local detector that sees the light, or "" when none does.
+    ''' </summary>
+    Private Sub RetrieveOpticalPowerForChannel(ByVal unit As Integer, ByVal laser As Integer, ByVal results() As String)
+        Dim laserCommand As String = ""
+        Dim detectorCommand As String = ""
+        SyncLock results
+            If Not (litResults Is results AndAlso litLaser = laser) Then
+                DetermineLaserCommands(laser, laserCommand, detectorCommand)
+                If TypeOf DetermineDeviceForLaser(laser) Is PT5 Then CType(DetermineDeviceForLaser(laser), PT5).Write(laserCommand)
+                litResults = results
+                litLaser = laser
+            End If
+        End SyncLock
+        results(unit) = Globals.gSettings.DeviceList(unit).FindBrightestLaser(DetermineDetectorIndexOnUnit(laser))
+    End Sub
 
     ''' <summary>
     ''' Each entry's position is the unit it came from. Adding the channel counts of all earlier

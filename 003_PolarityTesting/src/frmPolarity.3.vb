@@ -25,6 +25,7 @@ Partial Public Class frmPolarity
         Dim ts(Gsettings.DeviceList.Count - 1) As Thread
 
         Me.mpo = False
+        stackedResult = Nothing
 
         startTime = DateTime.Now()
 
@@ -60,7 +61,9 @@ Partial Public Class frmPolarity
                             ' One thread per unit, each writing only its own slot j of results.
                             ' All threads are joined before results is read, so reading starts
                             ' only after every unit has answered.
-                            ts(j) = New Thread(Sub() RetrieveOpticalPowerForChannel(j, i, results))
+                            ' Each thread gets its own copy of j; the loop variable itself moves on.
+                            Dim unit As Integer = j
+                            ts(j) = New Thread(Sub() RetrieveOpticalPowerForChannel(unit, i, results))
                             ts(j).Start()
                         Next
 
@@ -112,6 +115,7 @@ Partial Public Class frmPolarity
 
 
                 Next 'each channel in configuration is connected
+                stackedResult = res.Split(New Char() {" "c, vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
 
             Else
 
@@ -158,12 +162,12 @@ Partial Public Class frmPolarity
 
         Try
 
-            resultss = Gsettings.DeviceList(0).Result
+            resultss = If(stackedResult, Gsettings.DeviceList(0).Result)
 
             ' And binds tighter than Or, so this reads as (firmware above 2.11 And PT5) Or PT1.
             ' Every PT1 uses this compact layout whatever its firmware, and findConnections makes
             ' the same test.
-            If Gsettings.DeviceList(0).FWVersion > 2.11 And TypeOf Gsettings.DeviceList(0) Is PT5 Or TypeOf Gsettings.DeviceList(0) Is PT1 Then
+            If stackedResult Is Nothing AndAlso (Gsettings.DeviceList(0).FWVersion > 2.11 And TypeOf Gsettings.DeviceList(0) Is PT5 Or TypeOf Gsettings.DeviceList(0) Is PT1) Then
 
                 ' In this layout entry 0 is not a channel, and entries 1 to conType hold the input
                 ' seen for each output. So conType channels need conType + 1 entries; 12 channels
@@ -422,9 +426,9 @@ Partial Public Class frmPolarity
         Dim input(prmChannels - 1) As Integer
         Dim resultss() As String = {}
 
-        resultss = Gsettings.DeviceList(0).Result
+        resultss = If(stackedResult, Gsettings.DeviceList(0).Result)
 
-        If Gsettings.DeviceList(0).FWVersion > 2.11 And TypeOf Gsettings.DeviceList(0) Is PT5 Or TypeOf Gsettings.DeviceList(0) Is PT1 Then
+        If stackedResult Is Nothing AndAlso (Gsettings.DeviceList(0).FWVersion > 2.11 And TypeOf Gsettings.DeviceList(0) Is PT5 Or TypeOf Gsettings.DeviceList(0) Is PT1) Then
 
             equalLengths = True
 

@@ -258,7 +258,7 @@ incrementer:
                         ' Each channel writes three cells: its status from column 12 on, its
                         ' channel number under Output, and grid column 1 of its row under Input.
                         For i = 0 To chan - 1
-                            m.SetCellValue(emptySpot, counter + i, fiberStatus(i))
+                            m.SetCellValue(emptySpot, counter + i, gSettings.fiberStatus(i))
                             'finish creation of headers
                             m.SetCellValue(emptySpot, counter + i + .RowCount, i + 1)
                             'make data columns

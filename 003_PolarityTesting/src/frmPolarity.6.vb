@@ -268,7 +268,7 @@ Partial Public Class frmPolarity
 
         Dim cfc As CustomField 'current field config
         For i = 0 To 6
-            cfc = gSettings.ActiveHeaderConfig.Item(i)
+            cfc = gSettings.ActiveHeaderConfig(i)
             Dim cfdval 'current field data value
             Try
                 ' endIndex is exclusive: startIndex 4 and endIndex 10 on "AB12345678901" give

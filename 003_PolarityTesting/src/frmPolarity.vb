@@ -41,6 +41,11 @@ Partial Public Class frmPolarity
     Private alreadyFocused As Boolean
 
     Private customConnectionList() As String
+    ' The inputs a stacked test gathered, in the "Laser i Input j" layout; Nothing for one unit.
+    Private stackedResult() As String
+    ' The laser that RetrieveOpticalPowerForChannel last lit, and for which test's results.
+    Private litLaser As Integer
+    Private litResults As String()
 
     'use to resize the screen back
     Dim tmr As New System.Timers.Timer()
