@@ -1,0 +1,22 @@
+''' <summary>
+''' Job P1 and the rules that the start rests on: config.xml into the cable list, the ports that
+''' count as connected, and the header names on the header labels.
+''' </summary>
+Public Class MainWindowTests
+
+    <Fact>
+    Public Sub FirstStartMakesConfigAndSettings()
+        NewHome()
+        Dim main = OpenMain()
+
+        Dim config = XDocument.Load(Folder & "config.xml")
+        Assert.Equal({"TypeA12Channel", "TypeA24Channel", "TypeB12Channel", "TypeB24Channel", "TypeC12Channel", "TypeC24Channel"},
+                     config.Root.Elements("type").Select(Function(t) t.@name))
+        Assert.Equal({"Cable Type A", "Cable Type B", "Cable Type C"}, main.cmbCable.Items.Cast(Of String))
+        Assert.Equal("Part Number", main.lblCust1.Text)
+
+        ClickOn(main.lblClose)
+        Dim settings = XDocument.Load(Folder & "settings.xml")
+        Assert.Equal(Folder & "config.xml", settings.Root.Element("ConfigFile").Value)
+    End Sub
+End Class
