@@ -1342,7 +1342,7 @@ Public Class Excel
             End If
             fillID = CType(cellformats.ElementAt(styleIndex), CellFormat).FillId
             fillstyle = stylesheet.Fills.Cast(Of Fill)().ElementAt(CInt(fillID.Value))
-            hex = fillstyle.PatternFill.ForegroundColor
+            hex = If(fillstyle.PatternFill.ForegroundColor, New ForegroundColor())
             If Not hex.Indexed Is Nothing Then
                 ' Indexed colours are looked up in the stylesheet's own IndexedColors list, so
                 ' that list must exist for indexed fills.
