@@ -134,8 +134,10 @@ Partial Public Class frmPolarity
                     sw.WriteStartElement("headers")
                     sw.WriteAttributeString("name", hf.name)
                     sw.WriteAttributeString("barcodelength", hf.barcodeLength)
-                    sw.WriteAttributeString("configid", hf.configID)
-                    sw.WriteAttributeString("testtype", hf.testType)
+                    ' A configuration without a code ID or test type keeps the attribute out, so that it
+                    ' reads back as Nothing and does not match every scanned code.
+                    If hf.configID IsNot Nothing Then sw.WriteAttributeString("configid", hf.configID)
+                    If hf.testType IsNot Nothing Then sw.WriteAttributeString("testtype", hf.testType)
                     ' Seven fields, 0 to 6, matching headerItems and tb1 to tb7.
                     For ix = 0 To 6
                         sw.WriteStartElement("field")

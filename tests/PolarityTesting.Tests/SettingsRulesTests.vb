@@ -96,13 +96,24 @@ Public Class SettingsRulesTests
         dialog.nudEnd2.Value = 9
         dialog.btnSave.PerformClick()
         dialog.Close()
+        ' Closing saves settings.xml; the next start reads the configurations back.
+        ClickOn(main.lblClose)
+        PolarityTesting.My.MyProject.Forms.frmPolarity = Nothing
+        Globals.gSettings = New clsSettings
+        main = OpenMain()
+        Globals.gSettings.SwitchActiveHeaderConfig("Trunk")
 
-        Globals.barcode = "TR1234567"
-        GetType(frmPolarity).GetMethod("processScanResults", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing)
-
+        Scan(main, "XX1234567")
         Assert.Equal("Trunk", Globals.gSettings.ActiveHeaderConfig.name)
+
+        Scan(main, "TR1234567")
         Assert.Equal("1234", main.tbCust1.Text)
         Assert.Equal("567", main.tbCust2.Text)
         Assert.Equal("Serial", main.lblCust2.Text)
+    End Sub
+
+    Private Shared Sub Scan(main As frmPolarity, code As String)
+        Globals.barcode = code
+        GetType(frmPolarity).GetMethod("processScanResults", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing)
     End Sub
 End Class
