@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports PolarityTesting
 
 ''' <summary>
 ''' The supervisor password dialogs, driven through their own boxes and buttons. They create forms,
