@@ -1,4 +1,3 @@
-
 ''' <summary>
 ''' The supervisor password dialogs, driven through their own boxes and buttons. They create forms,
 ''' so DISPLAY must be set (run under xvfb-run).
