@@ -166,8 +166,8 @@ Public Class ConnectionConfig
 
     Private Sub Label1_Click(sender As Object, e As EventArgs) Handles Label1.Click
         ' RemoveAt moves each later device one position earlier in the list.
-        gSettings.DeviceList(0).Release()
-        gSettings.DeviceList.RemoveAt(0)
+        gSettings.DeviceList(CInt(cmbDevice1.Text) - 1).Release()
+        gSettings.DeviceList.RemoveAt(CInt(cmbDevice1.Text) - 1)
         Label1.Visible = False
         Label1.Enabled = False
         lblDevice1.Text = ""
@@ -179,8 +179,8 @@ Public Class ConnectionConfig
     End Sub
 
     Private Sub Label2_Click(sender As Object, e As EventArgs) Handles Label2.Click
-        gSettings.DeviceList(1).Release()
-        gSettings.DeviceList.RemoveAt(1)
+        gSettings.DeviceList(CInt(cmbDevice2.Text) - 1).Release()
+        gSettings.DeviceList.RemoveAt(CInt(cmbDevice2.Text) - 1)
         Label2.Visible = False
         Label2.Enabled = False
         lblDevice2.Text = ""
@@ -191,8 +191,8 @@ Public Class ConnectionConfig
     End Sub
 
     Private Sub Label3_Click(sender As Object, e As EventArgs) Handles Label3.Click
-        gSettings.DeviceList(2).Release()
-        gSettings.DeviceList.RemoveAt(2)
+        gSettings.DeviceList(CInt(cmbDevice3.Text) - 1).Release()
+        gSettings.DeviceList.RemoveAt(CInt(cmbDevice3.Text) - 1)
         Label3.Visible = False
         Label3.Enabled = False
         lblDevice3.Text = ""
@@ -203,8 +203,8 @@ Public Class ConnectionConfig
     End Sub
 
     Private Sub Label4_Click(sender As Object, e As EventArgs) Handles Label4.Click
-        gSettings.DeviceList(3).Release()
-        gSettings.DeviceList.RemoveAt(3)
+        gSettings.DeviceList(CInt(cmbDevice4.Text) - 1).Release()
+        gSettings.DeviceList.RemoveAt(CInt(cmbDevice4.Text) - 1)
         Label4.Visible = False
         Label4.Enabled = False
         lblDevice4.Text = ""
@@ -215,8 +215,8 @@ Public Class ConnectionConfig
     End Sub
 
     Private Sub Label5_Click(sender As Object, e As EventArgs) Handles Label5.Click
-        gSettings.DeviceList(4).Release()
-        gSettings.DeviceList.RemoveAt(4)
+        gSettings.DeviceList(CInt(cmbDevice5.Text) - 1).Release()
+        gSettings.DeviceList.RemoveAt(CInt(cmbDevice5.Text) - 1)
         Label5.Visible = False
         Label5.Enabled = False
         lblDevice5.Text = ""
@@ -227,8 +227,8 @@ Public Class ConnectionConfig
     End Sub
 
     Private Sub Label6_Click(sender As Object, e As EventArgs) Handles Label6.Click
-        gSettings.DeviceList(5).Release()
-        gSettings.DeviceList.RemoveAt(5)
+        gSettings.DeviceList(CInt(cmbDevice6.Text) - 1).Release()
+        gSettings.DeviceList.RemoveAt(CInt(cmbDevice6.Text) - 1)
         Label6.Visible = False
         Label6.Enabled = False
         lblDevice6.Text = ""

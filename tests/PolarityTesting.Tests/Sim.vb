@@ -5,13 +5,14 @@
 Friend Class Sim
     Implements IDisposable
     Private ReadOnly proc As Process
+    Private ReadOnly units As Integer
 
     Friend Sub New(ParamArray args As String())
         Dim root As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", ".."))
         Dim exe As String = IO.Path.Combine(root, "stubs", "DeviceSim", "bin", "Debug", "net48", "DeviceSim.exe")
         proc = Process.Start(New ProcessStartInfo("mono", """" & exe & """ --stdin " & String.Join(" ", args)) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True})
-        Dim units As Integer = args.Count(Function(a) a = "--unit")
+        units = args.Count(Function(a) a = "--unit")
         For i = 1 To units + 1
             Dim line As String = proc.StandardOutput.ReadLine()
             If line Is Nothing Then Throw New InvalidOperationException("DeviceSim did not start")
@@ -32,6 +33,20 @@ Friend Class Sim
         proc.StandardInput.WriteLine("cable " & spec)
         Threading.Thread.Sleep(200)
     End Sub
+
+    ''' <summary>
+    ''' Each unit's laser now, in unit order, as DeviceSim's "state" says it: "laser 5",
+    ''' "laser 5 flashing" or "laser 0" (off).
+    ''' </summary>
+    Friend Function State() As String()
+        proc.StandardInput.WriteLine("state")
+        Dim lasers As New List(Of String)
+        Do While lasers.Count < units
+            Dim m = Text.RegularExpressions.Regex.Match(proc.StandardOutput.ReadLine(), "^\S+ unit \d+: (laser .*)$")
+            If m.Success Then lasers.Add(m.Groups(1).Value)
+        Loop
+        Return lasers.ToArray()
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         ' "quit" lets DeviceSim stop the socat processes of its pty links.

@@ -1,0 +1,209 @@
+''' <summary>
+''' Jobs P2, P3, P6, P7 and P13 run through the main window and its dialogs against units played by
+''' DeviceSim. The dialogs are modal, so each one is worked from a timer once it shows.
+''' </summary>
+Public Class DeviceJobTests
+    Implements IDisposable
+
+    Private Const Usb As String = "USB0::0x1234::0xD008::SN0002::INSTR"
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("VISA_RESOURCES", Nothing)
+        Globals.unlocked = False
+    End Sub
+
+    ''' <summary>
+    ''' The main window on a fresh home whose settings.xml lists these device addresses.
+    ''' </summary>
+    Private Shared Function Window(ParamArray devices As String()) As frmPolarity
+        NewHome(Settings(Folder & "config.xml", String.Concat(devices.Select(Function(d) vbLf & "<device>" & d & "</device>")) & vbLf), "<root></root>")
+        Return OpenMain()
+    End Function
+
+    Private Shared Sub UsbAt(port As Integer)
+        Environment.SetEnvironmentVariable("VISA_RESOURCES", Usb & "=127.0.0.1:" & port)
+    End Sub
+
+    ''' <summary>
+    ''' Runs open (which shows a modal T) and, once T shows, works it with steps; T is closed if the
+    ''' steps leave it open, and a failure in them is thrown here.
+    ''' </summary>
+    Private Shared Sub WhileShown(Of T As Form)(open As Action, steps As Action(Of T))
+        Dim failure As Exception = Nothing
+        Dim tick As New Timer With {.Interval = 100}
+        AddHandler tick.Tick, Sub()
+                                  Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                  If dlg Is Nothing Then Return
+                                  tick.Stop()
+                                  Try
+                                      steps(dlg)
+                                  Catch ex As Exception
+                                      failure = ex
+                                  End Try
+                                  If dlg.Visible Then dlg.Close()
+                              End Sub
+        tick.Start()
+        open()
+        tick.Dispose()
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
+    Private Shared Sub WaitUntil(done As Func(Of Boolean), Optional seconds As Integer = 10)
+        Dim until = Now.AddSeconds(seconds)
+        Do Until done() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' The units' lasers reach the expected state (commands to a unit arrive a little later).
+    ''' </summary>
+    Private Shared Sub Lasers(sim As Sim, ParamArray expected As String())
+        Dim seen As String() = Nothing
+        WaitUntil(Function()
+                      seen = sim.State()
+                      Return seen.SequenceEqual(expected)
+                  End Function, 3)
+        Assert.Equal(expected, seen)
+    End Sub
+
+    Private Shared Sub Press(target As Control, button As MouseButtons)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {New MouseEventArgs(button, 1, 0, 0, 0)})
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionSetupFindsUnitsReordersAndRemovesOne()
+        Using sim As New Sim("--unit", "pt5:12:2.20:tcp=127.0.0.1:6222:pty=/dev/ttyS_COM22", "--unit", "pt1:12:1.3.8:tcp=127.0.0.1:6223")
+            UsbAt(6223)
+            Dim main = Window()
+            ClickOn(main.lblSettings)
+
+            WhileShown(Of ConnectionConfig)(Sub() main.btnConnectionConfig.PerformClick(),
+                Sub(dlg)
+                    Dim names = {dlg.lblDevice1, dlg.lblDevice2, dlg.lblDevice3, dlg.lblDevice4, dlg.lblDevice5, dlg.lblDevice6}.Select(Function(l) l.Text).ToList()
+                    Dim numbers = {dlg.cmbDevice1, dlg.cmbDevice2, dlg.cmbDevice3, dlg.cmbDevice4, dlg.cmbDevice5, dlg.cmbDevice6}
+                    Dim removers = {dlg.Label1, dlg.Label2, dlg.Label3, dlg.Label4, dlg.Label5, dlg.Label6}
+                    Dim pt5 = names.IndexOf("PT5-12 on /dev/ttyS_COM22"), pt1 = names.IndexOf("PT1-12 on USB")
+                    Assert.True(pt5 >= 0 AndAlso pt1 >= 0, String.Join(", ", names))
+
+                    ' The USB unit is made first; the PT5 row, now second, is removed.
+                    numbers(pt1).SelectedItem = "1"
+                    Assert.Equal("PT1-12 on USB", Globals.gSettings.DeviceList(0).Name)
+                    ClickOn(removers(pt5))
+                    dlg.btnOK.PerformClick()
+                End Sub)
+
+            Dim listed = Globals.gSettings.DeviceList.Select(Function(d) d.Name).ToList()
+            Assert.Equal("PT1-12 on USB", listed(0))
+            Assert.DoesNotContain("PT5-12 on /dev/ttyS_COM22", listed)
+            Assert.Equal(listed.Count & " connected devices", main.lblConnectedDevices.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EthernetUnitIsAddedByAddressAndPortAndAWrongOneFailsToConnect()
+        Using sim As New Sim("--unit", "pt1:12:1.3.8:tcp=127.0.0.1:6224")
+            Dim main = Window()
+            ClickOn(main.lblSettings)
+
+            WhileShown(Of ConfigEthernet)(Sub() main.btnAddEth.PerformClick(),
+                Sub(dlg)
+                    ' An address that is no IP address, then one where nothing answers.
+                    For Each target In {"300.000.000.001:6224", "127.000.000.001:6299"}
+                        dlg.mtbIP.Text = target.Split(":"c)(0)
+                        dlg.mtbPort.Text = target.Split(":"c)(1)
+                        dlg.btnTest.PerformClick()
+                        Assert.Equal({"Failed to connect", "Cancel"}, {dlg.lblEthTest.Text, dlg.btnAddDevice.Text})
+                    Next
+                    dlg.mtbPort.Text = "6224"
+                    dlg.btnTest.PerformClick()
+                    Assert.Equal({"Connected", "Add Device"}, {dlg.lblEthTest.Text, dlg.btnAddDevice.Text})
+                    dlg.btnAddDevice.PerformClick()
+                End Sub)
+
+            Assert.Equal({"PT1-12 on 127.0.0.1"}, Globals.gSettings.DeviceList.Select(Function(d) d.Name))
+            Assert.Equal("1 connected devices", main.lblConnectedDevices.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VflPanelLightsFlashesStepsAndTurnsOffChannels()
+        Using sim As New Sim("--unit", "pt5:12:2.20:tcp=127.0.0.1:6225:pty=/dev/ttyS_COM23", "--unit", "pt1:12:1.3.8:tcp=127.0.0.1:6226")
+            UsbAt(6226)
+            Dim main = Window("/dev/ttyS_COM23", Usb)
+            ClickOn(main.lblVFL)
+            Dim channel = Function(n As Integer) main.flpVFL.Controls("ch" & n)
+            Assert.Equal(24, main.flpVFL.Controls.Count)
+
+            Press(channel(5), MouseButtons.Left)
+            Lasers(sim, "laser 5", "laser 0")
+            ' Channel 17 is the PT1's fifth; the PT5 goes off first.
+            Press(channel(17), MouseButtons.Right)
+            Lasers(sim, "laser 0", "laser 5 flashing")
+
+            main.btnSequence.PerformClick()
+            Lasers(sim, "laser 2", "laser 5 flashing")
+            main.btnTurnOff.PerformClick()
+            Assert.False(main.Timer2.Enabled)
+            Lasers(sim, "laser 0", "laser 0")
+
+            ' Turn Off went back to channel 1: Left wraps to 24, Right to 1, Space steps to 2.
+            Dim key = GetType(frmPolarity).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            key.Invoke(main, {New Message(), Keys.Left})
+            Lasers(sim, "laser 0", "laser 12")
+            key.Invoke(main, {New Message(), Keys.Right})
+            Lasers(sim, "laser 1", "laser 12")
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {New KeyEventArgs(Keys.Space)})
+            Lasers(sim, "laser 2", "laser 12")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CustomTypeIsDiscoveredFromTheCableSavedAndDeleted()
+        ' Pairs swapped here and there, fibre 12 dark.
+        Dim inputs = {"3", "1", "2", "5", "4", "6", "8", "7", "9", "12", "10", "0"}
+        Dim map = "map=" & String.Join(",", inputs.Select(Function(v, i) (i + 1) & ":" & v))
+        Using sim As New Sim("--unit", "pt5:12:2.70:tcp=127.0.0.1:6227:pty=/dev/ttyS_COM24", "--cable", map)
+            Dim main = Window("/dev/ttyS_COM24")
+            Globals.unlocked = True
+            main.ChangeEnableStatus(True)
+            ClickOn(main.lblSettings)
+
+            WhileShown(Of CustomConfigScalable)(Sub() main.btnCustomConfig.PerformClick(),
+                Sub(dlg)
+                    dlg.cmbNumberFibers.SelectedItem = "12"
+                    WhileShown(Of msgForm)(Sub() dlg.btnDiscover.PerformClick(), Sub(confirm) confirm.btnOK.PerformClick())
+                    WaitUntil(Function() dlg.btnSave.Enabled, 20)
+                    Assert.Equal(inputs, dlg.dgvMappingFirstPart.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
+                    dlg.txtPolarity.Text = "Found12"
+                    dlg.btnSave.PerformClick()
+                End Sub)
+
+            Dim found = XDocument.Load(Folder & "config.xml").Root.Elements("type").Single(Function(t) t.@name = "Found12")
+            Assert.Equal(inputs.Select(Function(v, i) (i + 1) & ">" & v), found.Elements("pair").Select(Function(p) p.<from>.Value & ">" & p.<to>.Value))
+
+            main.cmbDelete.SelectedItem = "Found12"
+            main.btnDel.PerformClick()
+            Assert.DoesNotContain("Found12", XDocument.Load(Folder & "config.xml").Root.Elements("type").Select(Function(t) t.@name))
+            Assert.DoesNotContain("Found12", main.cmbDelete.Items.Cast(Of String))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTurnsLasersOffAndSavesTheDevices()
+        Using sim As New Sim("--unit", "pt5:12:2.20:tcp=127.0.0.1:6228:pty=/dev/ttyS_COM25", "--unit", "pt1:12:1.3.8:tcp=127.0.0.1:6229")
+            UsbAt(6229)
+            Dim main = Window("/dev/ttyS_COM25", Usb)
+            Globals.gSettings.DeviceList(0).Vfl(4)
+            Globals.gSettings.DeviceList(1).Vfl(7)
+            Lasers(sim, "laser 4", "laser 7")
+            IO.File.Delete(Folder & "settings.xml")
+
+            ClickOn(main.lblClose)
+
+            Lasers(sim, "laser 0", "laser 0")
+            Assert.Equal({"/dev/ttyS_COM25", Usb}, XDocument.Load(Folder & "settings.xml").Root.<devices>.<device>.Select(Function(d) d.Value))
+        End Using
+    End Sub
+End Class
