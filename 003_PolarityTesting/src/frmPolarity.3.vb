@@ -194,7 +194,7 @@ Partial Public Class frmPolarity
 
                     ' Setting ColumnCount to 2 drops any earlier status column, so the image
                     ' column added here is always index 2.
-                    .Columns.Add(New DataGridViewImageColumn(True))
+                    .Columns.Add(New DataGridViewImageColumn())
 
                     .Columns(2).SortMode = DataGridViewColumnSortMode.NotSortable
                     .Columns(2).HeaderText = "Status"
@@ -235,7 +235,7 @@ Partial Public Class frmPolarity
                     .Columns(1).HeaderText = "Input"
                     .Columns(1).SortMode = DataGridViewColumnSortMode.NotSortable
 
-                    .Columns.Add(New DataGridViewImageColumn(True))
+                    .Columns.Add(New DataGridViewImageColumn())
 
                     .Columns(2).SortMode = DataGridViewColumnSortMode.NotSortable
                     .Columns(2).HeaderText = "Status"
