@@ -1119,6 +1119,7 @@ Partial Class frmPolarity
         DataGridViewCellStyle10.ForeColor = System.Drawing.Color.FromArgb(CType(CType(74, Byte), Integer), CType(CType(74, Byte), Integer), CType(CType(74, Byte), Integer))
         Me.dgvResult.RowsDefaultCellStyle = DataGridViewCellStyle10
         Me.dgvResult.Size = New System.Drawing.Size(270, 601)
+        Me.dgvResult.RowTemplate.Height = 30
         Me.dgvResult.TabIndex = 0
         '
         'txtResult
