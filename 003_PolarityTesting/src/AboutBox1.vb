@@ -6,11 +6,8 @@ Public Class AboutBox1
 
     Private Sub AboutBox1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim info = My.Application.Info
-        ' An empty AssemblyTitle falls back to the file name, as Windows does for the window title.
-        Dim title As String = If(String.IsNullOrEmpty(info.Title), info.AssemblyName, info.Title)
-
-        Me.Text = "About " & title
-        lblTitle.Text = title
+        Me.Text = "About " & info.Title
+        lblTitle.Text = info.Title
         lblVersion.Text = "Version " & info.Version.ToString()
         lblCompany.Text = info.CompanyName
         lblCopyright.Text = info.Copyright

@@ -426,8 +426,9 @@ Partial Public Class frmPolarity
         Dim detectorCommand As String = ""
         SyncLock results
             If Not (litResults Is results AndAlso litLaser = laser) Then
+                Dim owner As Device = DetermineDeviceForLaser(laser)
                 DetermineLaserCommands(laser, laserCommand, detectorCommand)
-                If TypeOf DetermineDeviceForLaser(laser) Is PT5 Then CType(DetermineDeviceForLaser(laser), PT5).Write(laserCommand)
+                If TypeOf owner Is PT5 Then CType(owner, PT5).Write(laserCommand)
                 litResults = results
                 litLaser = laser
             End If
