@@ -730,7 +730,7 @@ Public Class Excel
         ' Sets DataType and CellValue on cCell and returns the same Cell. Nothing gives an empty
         ' value and leaves the previous DataType in place. A String containing "," is never
         ' written as a number, so "1,5" is stored as text. A String starting with "=" becomes a
-        ' formula with a cached value of "0".
+        ' formula (stored without the "=", as xlsx holds it) with a cached value of "0".
         If value Is Nothing Then
             cCell.CellValue = New CellValue("")
         Else
@@ -745,7 +745,7 @@ Public Class Excel
                 cCell.DataType = CellValues.String
                 If Not sValue.Count = 0 Then
                     If sValue.Chars(0) = "=" Then
-                        cCell.CellFormula = New CellFormula(sValue)
+                        cCell.CellFormula = New CellFormula(sValue.Substring(1))
                         cCell.CellValue = New CellValue("0")
                     Else
                         cCell.CellValue = New CellValue(sValue)

@@ -200,9 +200,9 @@ Partial Public Class frmPolarity
                         For Each row As DataGridViewRow In dgvResult.Rows
                             Dim result = CType(row.Cells(2), DataGridViewImageCell)
                             If row.Cells(0).Value.ToString <> row.Cells(1).Value.ToString Then
-                                result.Value = My.Resources.incorrect
+                                result.Value = Judged(row, False)
                             Else
-                                result.Value = My.Resources.check
+                                result.Value = Judged(row, True)
                             End If
                         Next
                     ' Reverse wiring: row 1 expects the highest channel and each later row one
@@ -213,9 +213,9 @@ Partial Public Class frmPolarity
                         For Each row As DataGridViewRow In dgvResult.Rows
                             Dim result = CType(row.Cells(2), DataGridViewImageCell)
                             If Not IsNumeric(row.Cells(1).Value) OrElse row.Cells(1).Value <> CStr(counter) Then
-                                result.Value = My.Resources.incorrect
+                                result.Value = Judged(row, False)
                             Else
-                                result.Value = My.Resources.check
+                                result.Value = Judged(row, True)
                             End If
                             counter -= 1
                         Next
@@ -229,9 +229,9 @@ Partial Public Class frmPolarity
                                         (CInt(row.Cells(0).Value) Mod 2 = 0 AndAlso CInt(row.Cells(1).Value) <> CInt(row.Cells(0).Value) - 1) OrElse
                                  (CInt(row.Cells(0).Value) Mod 2 = 1 AndAlso CInt(row.Cells(1).Value) <> CInt(row.Cells(0).Value) + 1) Then
 
-                                result.Value = My.Resources.incorrect
+                                result.Value = Judged(row, False)
                             Else
-                                result.Value = My.Resources.check
+                                result.Value = Judged(row, True)
                             End If
                         Next
                     ' Custom cables: a nonzero expected value must match exactly, and an expected
@@ -246,17 +246,17 @@ Partial Public Class frmPolarity
                             If customConnectionList(CInt(row.Cells(0).Value) - 1) <> 0 Then
                                 If Not IsNumeric(row.Cells(1).Value) OrElse
                                            CInt(row.Cells(1).Value) <> customConnectionList(CInt(row.Cells(0).Value) - 1) Then
-                                    result.Value = My.Resources.incorrect
+                                    result.Value = Judged(row, False)
                                     Continue For
                                 End If
                             End If
 
                             If row.Cells(1).Value = "-" And customConnectionList(CInt(row.Cells(0).Value) - 1) = 0 Then
-                                result.Value = My.Resources.check
+                                result.Value = Judged(row, True)
                             ElseIf customConnectionList(CInt(row.Cells(0).Value) - 1) = 0 And CInt(row.Cells(1).Value) <> 0 Then
-                                result.Value = My.Resources.incorrect
+                                result.Value = Judged(row, False)
                             Else
-                                result.Value = My.Resources.check
+                                result.Value = Judged(row, True)
                             End If
 
                         Next
@@ -264,7 +264,7 @@ Partial Public Class frmPolarity
             ElseIf Me.lblStatus.Text = "PASS" AndAlso Globals.pass = 0 Then
                 For Each row As DataGridViewRow In dgvResult.Rows
                     Dim result = CType(row.Cells(2), DataGridViewImageCell)
-                    result.Value = My.Resources.check
+                    result.Value = Judged(row, True)
                 Next
 
             End If
@@ -280,6 +280,14 @@ Partial Public Class frmPolarity
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' The row's status mark, with the same judgement kept as its fibre's status for the export.
+    ''' </summary>
+    Private Function Judged(row As DataGridViewRow, pass As Boolean) As Image
+        gSettings.fiberStatus(row.Index) = If(pass, "PASS", "FAIL")
+        Return If(pass, My.Resources.check, My.Resources.incorrect)
+    End Function
 #End Region
 
 #Region "Sending Command"

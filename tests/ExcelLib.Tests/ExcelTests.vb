@@ -65,7 +65,7 @@ Public Class ExcelTests
         Dim b = x.getSheetData(0).Descendants(Of Cell)().Where(Function(c) c.CellReference.Value = "B1" Or c.CellReference.Value = "C1")
         Assert.All(b, Sub(c) Assert.Equal(CellValues.Boolean, c.DataType.Value))
         Assert.Equal({"1", "0"}, b.Select(Function(c) c.CellValue.Text))
-        Assert.Equal("A1*2", x.getSheetData(0).Descendants(Of CellFormula)().Single().Text.TrimStart("="c))
+        Assert.Equal("A1*2", x.getSheetData(0).Descendants(Of CellFormula)().Single().Text)
         x.terminate()
     End Sub
 
@@ -261,7 +261,7 @@ Public Class ExcelTests
         Assert.Equal({"Name", "Value", "Flag", "TRUE"}, RowOf(x, 3, 1, 4))
         Assert.Equal({"alpha", "1.5", "TRUE"}, RowOf(x, 3, 2, 3))
         Assert.Equal("@", x(2, 3))
-        Assert.Equal("B2+B3", x.getSheetData(2).Descendants(Of CellFormula)().Single().Text.TrimStart("="c))
+        Assert.Equal("B2+B3", x.getSheetData(2).Descendants(Of CellFormula)().Single().Text)
         Assert.Null(x.getCellValue(2, 1, 1))
         Assert.Equal("seq", x.getCellValue(1, 1, 1))
         x.terminate()
@@ -275,6 +275,7 @@ Public Class ExcelTests
         x.SetCellValue(1, 1, 1, "res")
         x.SetCellValue(2, 3, 1, "new")
         x.SetCellValue(2, 3, 2, CObj(9))
+        x.SetCellValue(2, 3, 4, "=B3*2")
         x.SaveExcelFile()
         Dim t As New Excel()
         t.OpenExcelFile(Styled("tc.xlsx"))
@@ -287,6 +288,7 @@ Public Class ExcelTests
         Assert.Equal({"Name", "Value", "Flag"}, RowOf(target, 1, 1, 3))
         Assert.Equal({"new", "9", "FALSE"}, RowOf(target, 1, 3, 3))
         Assert.Equal("res", target.getCellValue(2, 1, 1))
+        Assert.Equal({"B2+B3", "B3*2"}, target.getSheetData(0).Descendants(Of CellFormula)().Select(Function(f) f.Text).OrderBy(Function(s) s))
         target.terminate()
         ' The other file is left as it was and no working copy remains.
         other.OpenExcelFile(F(If(resultsInTemplate, "mc.xlsx", "tc.xlsx")))

@@ -50,6 +50,20 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ' Each fibre's status is the grid's mark for its row: a miswired cable with a dark fibre fails
+    ' exactly those fibres, then cable B tested as type A fails all, with nothing left over.
+    <Fact>
+    Public Sub DetailedFiberStatusIsTheGridsMark()
+        Using sim As New Sim("--unit", Pt5("2.20"), "--cable", "map=1:1,2:2,3:4,4:3,6:6,7:7,8:8,9:9,10:10,11:11,12:12")
+            Dim main = Start(extra:=Book & "<chkEnableDetail_Checked>True</chkEnableDetail_Checked>" & vbLf)
+            RunTest(main, "Cable Type A")
+            sim.Cable("B")
+            RunTest(main, "Cable Type A")
+            Assert.Equal("vvxxxvvvvvvv".Select(Function(c) If(c = "v"c, "PASS", "FAIL")), Row("results-12.xlsx", 2, 23).Skip(11))
+            Assert.Equal(Enumerable.Repeat("FAIL", 12), Row("results-12.xlsx", 3, 23).Skip(11))
+        End Using
+    End Sub
+
     ' A header field with auto-increment records its value and moves on by one; a value that does
     ' not end in a digit first gets "-1".
     <Theory>
