@@ -730,8 +730,8 @@ Partial Public Class frmPolarity
         'when dd boxes are opened, connect textboxes
 
         Dim cfgname = CStr(cmbHeaderConfig.SelectedItem)
-        ' Text boxes are refilled from the newly active config. Each assignment also runs the
-        ' TextChanged handlers.
+        ' Text boxes and auto-increment ticks are refilled from the newly active config. Each
+        ' assignment also runs the TextChanged and CheckedChanged handlers.
         Globals.gSettings.SwitchActiveHeaderConfig(cfgname)
         tb1.Text = Globals.gSettings.headerItems(0)
         tb2.Text = Globals.gSettings.headerItems(1)
@@ -740,6 +740,13 @@ Partial Public Class frmPolarity
         tb5.Text = Globals.gSettings.headerItems(4)
         tb6.Text = Globals.gSettings.headerItems(5)
         tb7.Text = Globals.gSettings.headerItems(6)
+        cbAuto1.Checked = Globals.gSettings.AutoIncrement(0)
+        cbAuto2.Checked = Globals.gSettings.AutoIncrement(1)
+        cbAuto3.Checked = Globals.gSettings.AutoIncrement(2)
+        cbAuto4.Checked = Globals.gSettings.AutoIncrement(3)
+        cbAuto5.Checked = Globals.gSettings.AutoIncrement(4)
+        cbAuto6.Checked = Globals.gSettings.AutoIncrement(5)
+        cbAuto7.Checked = Globals.gSettings.AutoIncrement(6)
         gbCust.Refresh()
 
     End Sub

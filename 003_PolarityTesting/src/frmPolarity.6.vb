@@ -114,11 +114,11 @@ Partial Public Class frmPolarity
 
         If currPanel = "pnlMain" Then
             'BARCODE SCAN RESULT HANDLING (INDEPENDENT OF KEY PRESS EVENT FOR CPU SPEED VARIATIONS)
-            If String.IsNullOrEmpty(barcode) Then
-                ' Each keystroke restarts a one-shot 75 ms timer. A scan counts as finished only
+            If time Is Nothing Then
+                ' Each keystroke restarts one one-shot 75 ms timer. A scan counts as finished only
                 ' after 75 ms with no key, so it does not depend on how fast the scanner types.
-                ' KeyDown fires before KeyPress, so the first key of a scan still sees an empty
-                ' barcode and creates the timer.
+                ' The timer is made once: a Shift key's KeyDown and its letter's both come before
+                ' the first KeyPress, so barcode cannot tell the first key of a scan.
                 time = New Timer(AddressOf HandleScanTimeElapsed, vbNull, 75, Timeout.Infinite)
             Else
                 time.Change(75, Timeout.Infinite)
@@ -239,6 +239,8 @@ Partial Public Class frmPolarity
                                 currLabel.Text = possibleHeader.FieldList(4).name
                             ElseIf currLabel.Name.Contains("6") Then
                                 currLabel.Text = possibleHeader.FieldList(5).name
+                            ElseIf currLabel.Name.Contains("7") Then
+                                currLabel.Text = possibleHeader.FieldList(6).name
                             End If
                         End If
                     Next

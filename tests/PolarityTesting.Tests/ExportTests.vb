@@ -81,6 +81,40 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ' Job P11: a scanner types an upper-case code (Shift down before each capital); after 75 ms of
+    ' quiet the configuration named by the code fills the labels and boxes, and one test runs.
+    ' Picking the other configuration in the settings panel shows its own auto-increment ticks.
+    <Fact>
+    Public Sub ScannedUpperCaseCodeRunsOneTest()
+        Dim headers = Function(name As String, seventh As String) "<headers name=""" & name & """ barcodelength=""0"" configid=""" & name & """>" & vbLf &
+            String.Join(vbLf, {"Line", "Part", "--", "--", "--", "--", seventh}.Select(Function(f, i) "<field name=""" & f & """ startindex=""" & 2 * i & """ endindex=""" & 2 * i + 2 & """>" & (i = 6) & "</field>")) & vbLf & "</headers>" & vbLf
+        Using New Sim("--unit", Pt5("2.20"), "--cable", "A")
+            Dim main = Start(extra:=Book & "<headerconfigs activeheader=""BE"">" & vbLf & headers("AL", "--") & headers("BE", "Batch") & "</headerconfigs>" & vbLf)
+            main.cmbCable.SelectedItem = "Cable Type A"
+            main.chbScanAutoRun.Checked = True
+            main.btnScanMode.PerformClick()
+            Dim key = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim press = GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            For Each c In "ALXY12SN0042OPJD"
+                If Char.IsUpper(c) Then key.Invoke(main, {New KeyEventArgs(Keys.ShiftKey Or Keys.Shift)})
+                key.Invoke(main, {New KeyEventArgs(CType(AscW(Char.ToUpper(c)), Keys) Or If(Char.IsUpper(c), Keys.Shift, Keys.None))})
+                press.Invoke(main, {New KeyPressEventArgs(c)})
+            Next
+            Dim until = Now.AddSeconds(3)
+            Do While Now < until
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            Loop
+            Assert.Equal({"AL", "XY", "12", "SN", "00", "42", "OP"}, {main.tbCust1, main.tbCust2, main.tbCust3, main.tbCust4, main.tbCust5, main.tbCust6, main.tbCust7}.Select(Function(t) t.Text))
+            Assert.Equal({"Line", "Part", "--", "--", "--", "--", "--"}, {main.lblCust1, main.lblCust2, main.lblCust3, main.lblCust4, main.lblCust5, main.lblCust6, main.lblCust7}.Select(Function(l) l.Text))
+            Assert.Equal({"AL", "XY"}, Row("results.xlsx", 2, 3).Skip(1))
+            Assert.Equal("", Row("results.xlsx", 3, 1)(0))
+            ClickOn(main.lblSettings)
+            main.cmbHeaderConfig.SelectedItem = "BE"
+            Assert.True(main.cbAuto7.Checked)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FullResultsFileGoesOnInNumberedFile()
         Using New Sim("--unit", Pt5("2.20"), "--cable", "A")
