@@ -131,9 +131,10 @@ Public Class ConnectionConfig
                 Next
                 ' boxList ends up holding the one number no other enabled box uses. For example,
                 ' with boxes 1,2,3, picking 2 in box 1 removes "2" and "3" and leaves {"1"}. Box 2
-                ' then shows 1, and devices 0 and 1 swap places.
-                For j = 0 To gSettings.DeviceList.Count - 1
-                    If connectionNumbers(j).Enabled Then
+                ' then shows 1, and the units at the places the two numbers name (1 and 0) swap.
+                ' Rows of no unit have no number.
+                For j = 0 To 5
+                    If connectionNumbers(j).Enabled AndAlso connectionNumbers(j).SelectedItem IsNot Nothing Then
                         If j <> secondIndex Then
                             boxList.Remove(connectionNumbers(j).SelectedItem.ToString)
                         End If
@@ -142,7 +143,7 @@ Public Class ConnectionConfig
 
                 If index > -1 And secondIndex > -1 Then
                     connectionNumbers(secondIndex).Text = boxList(0)
-                    swapPositions(index, secondIndex)
+                    swapPositions(CInt(senderObj.Text) - 1, CInt(boxList(0)) - 1)
                 End If
             End If
             Me.Refresh()
@@ -157,6 +158,22 @@ Public Class ConnectionConfig
         Dim temp As Device = gSettings.DeviceList(index1)
         gSettings.DeviceList(index1) = gSettings.DeviceList(index2)
         gSettings.DeviceList(index2) = temp
+    End Sub
+
+    ''' <summary>
+    ''' After a removal the rows left are numbered 1 to Count in their order, so the rows numbered
+    ''' above the removed one move up one number, and each box offers only those numbers. The
+    ''' swap logic does not run while the numbers are set.
+    ''' </summary>
+    Private Sub Renumber()
+        loaded = False
+        Dim rows = connectionNumbers.Where(Function(b) b.Enabled AndAlso b.SelectedItem IsNot Nothing).OrderBy(Function(b) CInt(b.Text)).ToList()
+        For Each box In rows
+            box.Items.Clear()
+            box.Items.AddRange(Enumerable.Range(1, rows.Count).Select(Function(n) n.ToString).ToArray())
+            box.SelectedItem = (rows.IndexOf(box) + 1).ToString
+        Next
+        loaded = True
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
@@ -175,6 +192,7 @@ Public Class ConnectionConfig
         cmbDevice1.Visible = False
         cmbDevice1.Enabled = False
         cmbDevice1.SelectedItem = -1
+        Renumber()
 
     End Sub
 
@@ -188,6 +206,7 @@ Public Class ConnectionConfig
         cmbDevice2.Visible = False
         cmbDevice2.Enabled = False
         cmbDevice2.SelectedItem = -1
+        Renumber()
     End Sub
 
     Private Sub Label3_Click(sender As Object, e As EventArgs) Handles Label3.Click
@@ -200,6 +219,7 @@ Public Class ConnectionConfig
         cmbDevice3.Visible = False
         cmbDevice3.Enabled = False
         cmbDevice3.SelectedItem = -1
+        Renumber()
     End Sub
 
     Private Sub Label4_Click(sender As Object, e As EventArgs) Handles Label4.Click
@@ -212,6 +232,7 @@ Public Class ConnectionConfig
         cmbDevice4.Visible = False
         cmbDevice4.Enabled = False
         cmbDevice4.SelectedItem = -1
+        Renumber()
     End Sub
 
     Private Sub Label5_Click(sender As Object, e As EventArgs) Handles Label5.Click
@@ -224,6 +245,7 @@ Public Class ConnectionConfig
         cmbDevice5.Visible = False
         cmbDevice5.Enabled = False
         cmbDevice5.SelectedItem = -1
+        Renumber()
     End Sub
 
     Private Sub Label6_Click(sender As Object, e As EventArgs) Handles Label6.Click
@@ -236,5 +258,6 @@ Public Class ConnectionConfig
         cmbDevice6.Visible = False
         cmbDevice6.Enabled = False
         cmbDevice6.SelectedItem = -1
+        Renumber()
     End Sub
 End Class

@@ -72,32 +72,42 @@ Public Class DeviceJobTests
         GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {New MouseEventArgs(button, 1, 0, 0, 0)})
     End Sub
 
+    ' Three units found; two reorders and two removals in one visit. After each step every row's
+    ' number names the place of its own unit in DeviceList, and OK keeps the unit left.
     <Fact>
-    Public Sub ConnectionSetupFindsUnitsReordersAndRemovesOne()
-        Using sim As New Sim("--unit", "pt5:12:2.20:tcp=127.0.0.1:6222:pty=/dev/ttyS_COM22", "--unit", "pt1:12:1.3.8:tcp=127.0.0.1:6223")
+    Public Sub ConnectionSetupFindsUnitsReordersAndRemovesThem()
+        Using sim As New Sim("--unit", "pt5:12:2.20:tcp=127.0.0.1:6222:pty=/dev/ttyS_COM22", "--unit", "pt5:12:2.20:tcp=127.0.0.1:6225:pty=/dev/ttyS_COM25", "--unit", "pt1:12:1.3.8:tcp=127.0.0.1:6223")
             UsbAt(6223)
             Dim main = Window()
             ClickOn(main.lblSettings)
+            Dim left As String = Nothing
 
             WhileShown(Of ConnectionConfig)(Sub() main.btnConnectionConfig.PerformClick(),
                 Sub(dlg)
                     Dim names = {dlg.lblDevice1, dlg.lblDevice2, dlg.lblDevice3, dlg.lblDevice4, dlg.lblDevice5, dlg.lblDevice6}.Select(Function(l) l.Text).ToList()
                     Dim numbers = {dlg.cmbDevice1, dlg.cmbDevice2, dlg.cmbDevice3, dlg.cmbDevice4, dlg.cmbDevice5, dlg.cmbDevice6}
                     Dim removers = {dlg.Label1, dlg.Label2, dlg.Label3, dlg.Label4, dlg.Label5, dlg.Label6}
-                    Dim pt5 = names.IndexOf("PT5-12 on /dev/ttyS_COM22"), pt1 = names.IndexOf("PT1-12 on USB")
-                    Assert.True(pt5 >= 0 AndAlso pt1 >= 0, String.Join(", ", names))
-
-                    ' The USB unit is made first; the PT5 row, now second, is removed.
-                    numbers(pt1).SelectedItem = "1"
-                    Assert.Equal("PT1-12 on USB", Globals.gSettings.DeviceList(0).Name)
-                    ClickOn(removers(pt5))
+                    Assert.Equal({"PT1-12 on USB", "PT5-12 on /dev/ttyS_COM22", "PT5-12 on /dev/ttyS_COM25"}, names.Take(3).OrderBy(Function(n) n))
+                    Dim agree = Sub()
+                                    Dim rows = Enumerable.Range(0, 6).Where(Function(i) numbers(i).Visible).OrderBy(Function(i) CInt(numbers(i).Text)).ToList()
+                                    Assert.Equal(rows.Select(Function(i) names(i)), Globals.gSettings.DeviceList.Select(Function(d) d.Name))
+                                    Assert.Equal(Enumerable.Range(1, rows.Count).Select(Function(n) n.ToString), rows.Select(Function(i) numbers(i).Text))
+                                    Assert.All(rows, Sub(i) Assert.Equal(rows.Count, numbers(i).Items.Count))
+                                End Sub
+                    numbers(0).SelectedItem = "3"
+                    agree()
+                    numbers(1).SelectedItem = "1"
+                    agree()
+                    ClickOn(removers(0))
+                    agree()
+                    ClickOn(removers(Enumerable.Range(1, 2).First(Function(i) numbers(i).Text = "1")))
+                    agree()
+                    left = Globals.gSettings.DeviceList.Single().Name
                     dlg.btnOK.PerformClick()
                 End Sub)
 
-            Dim listed = Globals.gSettings.DeviceList.Select(Function(d) d.Name).ToList()
-            Assert.Equal("PT1-12 on USB", listed(0))
-            Assert.DoesNotContain("PT5-12 on /dev/ttyS_COM22", listed)
-            Assert.Equal(listed.Count & " connected devices", main.lblConnectedDevices.Text)
+            Assert.Equal({left}, Globals.gSettings.DeviceList.Select(Function(d) d.Name))
+            Assert.Equal("1 connected devices", main.lblConnectedDevices.Text)
         End Using
     End Sub
 
