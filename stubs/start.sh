@@ -27,5 +27,5 @@ sleep 2
 home="${POLARITY_HOME:-$root/home}"
 mkdir -p "$home"
 cd "$home"
-LD_PRELOAD="$root/stubs/ptyfix/libptyfix.so" MONO_VISUAL_STYLES=gtkplus \
+LD_PRELOAD="$root/stubs/ptyfix/libptyfix.so" \
   mono "$root/003_PolarityTesting/src/bin/Debug/net48/PolarityTesting.exe"

@@ -14,6 +14,6 @@ if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:98
   sleep 1
 fi
-export MONO_VISUAL_STYLES=gtkplus LD_PRELOAD="$root/stubs/ptyfix/libptyfix.so"
+export LD_PRELOAD="$root/stubs/ptyfix/libptyfix.so"
 dotnet test PolarityTesting.slnx --no-build --filter "Category!=Discovery"
 bash stubs/netns-run.sh dotnet test tests/CommunicationsLib.Tests --no-build --filter Category=Discovery

@@ -131,7 +131,7 @@ Public Class ConnectionConfig
                 Next
                 ' boxList ends up holding the one number no other enabled box uses. For example,
                 ' with boxes 1,2,3, picking 2 in box 1 removes "2" and "3" and leaves {"1"}. Box 2
-                ' then shows 1, and the units at the places the two numbers name (1 and 0) swap.
+                ' then shows 1, and the units at places 2 and 1, which the two numbers name, swap.
                 ' Rows of no unit have no number.
                 For j = 0 To 5
                     If connectionNumbers(j).Enabled AndAlso connectionNumbers(j).SelectedItem IsNot Nothing Then

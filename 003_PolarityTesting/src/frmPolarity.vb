@@ -165,8 +165,8 @@ Partial Public Class frmPolarity
     End Sub
 
     Public Sub DrawGripper(ByVal e As PaintEventArgs)
-        ' The gripper is skipped when visual styles do not define the element.
-        If VisualStyleRenderer.IsElementDefined(VisualStyleElement.Status.Gripper.Normal) Then
+        ' The gripper is skipped when visual styles are not supported or do not define the element.
+        If VisualStyleRenderer.IsSupported AndAlso VisualStyleRenderer.IsElementDefined(VisualStyleElement.Status.Gripper.Normal) Then
             Dim renderer As New VisualStyleRenderer(VisualStyleElement.Status.Gripper.Normal)
             ' An 18 x 18 gripper sits 2 pixels in from the corner. For example, at Width 800 it
             ' spans x 780 to 797.

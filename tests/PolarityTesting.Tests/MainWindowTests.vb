@@ -14,6 +14,7 @@ Public Class MainWindowTests
                      config.Root.Elements("type").Select(Function(t) t.@name))
         Assert.Equal({"Cable Type A", "Cable Type B", "Cable Type C"}, main.cmbCable.Items.Cast(Of String))
         Assert.Equal("Part Number", main.lblCust1.Text)
+        main.DrawToBitmap(New Drawing.Bitmap(main.Width, main.Height), main.ClientRectangle) ' paints the window
 
         ClickOn(main.lblClose)
         Dim settings = XDocument.Load(Folder & "settings.xml")
