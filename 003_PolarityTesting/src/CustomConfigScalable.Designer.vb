@@ -131,6 +131,7 @@ Partial Class CustomConfigScalable
         Me.dgvMappingFirstPart.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders
         Me.dgvMappingFirstPart.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
         Me.dgvMappingFirstPart.Size = New System.Drawing.Size(1064, 68)
+        Me.dgvMappingFirstPart.RowTemplate.Height = 30
         Me.dgvMappingFirstPart.TabIndex = 329
         '
         'dgvMappingSecondPart
@@ -167,6 +168,7 @@ Partial Class CustomConfigScalable
         Me.dgvMappingSecondPart.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders
         Me.dgvMappingSecondPart.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
         Me.dgvMappingSecondPart.Size = New System.Drawing.Size(1064, 68)
+        Me.dgvMappingSecondPart.RowTemplate.Height = 30
         Me.dgvMappingSecondPart.TabIndex = 330
         '
         'lblDisplayed

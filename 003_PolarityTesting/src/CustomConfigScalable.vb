@@ -198,12 +198,14 @@ Public Class CustomConfigScalable
         dgvMappingSecondPart.Update()
 
         ' A grid with no columns gets no row, which is why the fill loops below check RowCount.
+        ' The row is made from RowTemplate, tall enough for the font (Mono draws no text in a
+        ' shorter row).
         If dgvMappingFirstPart.RowCount = 0 AndAlso dgvMappingFirstPart.ColumnCount > 0 Then
-            dgvMappingFirstPart.Rows.Add(New DataGridViewRow())
+            dgvMappingFirstPart.Rows.Add()
             dgvMappingFirstPart.Rows(0).HeaderCell.Value = "Input"
         End If
         If dgvMappingSecondPart.RowCount = 0 AndAlso dgvMappingSecondPart.ColumnCount > 0 Then
-            dgvMappingSecondPart.Rows.Add(New DataGridViewRow())
+            dgvMappingSecondPart.Rows.Add()
             dgvMappingSecondPart.Rows(0).HeaderCell.Value = "Input"
         End If
 

@@ -1120,6 +1120,7 @@ Partial Class frmPolarity
         Me.dgvResult.RowsDefaultCellStyle = DataGridViewCellStyle10
         Me.dgvResult.Size = New System.Drawing.Size(270, 601)
         Me.dgvResult.RowTemplate.Height = 30
+        Me.dgvResult.ColumnHeadersHeight = 30
         Me.dgvResult.TabIndex = 0
         '
         'txtResult
