@@ -115,11 +115,13 @@ Partial Public Class frmPolarity
                 sw.WriteStartDocument()
                 sw.WriteStartElement("root")
 
-                sw.WriteElementString("cbOverwrite_Checked", cbOverwrite.Checked)
-                sw.WriteElementString("chkEnableDetail_Checked", chkEnableDetail.Checked)
-                sw.WriteElementString("chkOrganizeByConfig_Checked", chkOrganizeByConfig.Checked)
-                sw.WriteElementString("cbBeep_Checked", cbBeep.Checked)
-                sw.WriteElementString("cbForce1_Checked", cbForce1.Checked)
+                ' The settings, not the boxes: the boxes are filled only when the panel opens, and
+                ' a close before that would otherwise save them unticked.
+                sw.WriteElementString("cbOverwrite_Checked", Globals.gSettings.OverwriteHeaders)
+                sw.WriteElementString("chkEnableDetail_Checked", Globals.gSettings.eDetail)
+                sw.WriteElementString("chkOrganizeByConfig_Checked", Globals.gSettings.eOrganizeByConfig)
+                sw.WriteElementString("cbBeep_Checked", Globals.gSettings.BeepOnFail)
+                sw.WriteElementString("cbForce1_Checked", Globals.gSettings.EnforceHeader)
 
                 sw.WriteStartElement("headerconfigs")
                 ' Header configs are read only through ActiveHeaderConfig, so each one is made
@@ -702,6 +704,10 @@ Partial Public Class frmPolarity
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnUpdatePwd.Click
         UpdatePassword.Show()
 
+    End Sub
+
+    Private Sub cbOverwrite_CheckedChanged(sender As Object, e As EventArgs) Handles cbOverwrite.CheckedChanged
+        Globals.gSettings.OverwriteHeaders = cbOverwrite.Checked
     End Sub
 
     Private Sub CheckBox1_CheckedChanged_1(sender As Object, e As EventArgs) Handles cbBeep.CheckedChanged

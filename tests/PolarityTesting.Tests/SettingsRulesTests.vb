@@ -112,6 +112,16 @@ Public Class SettingsRulesTests
         Assert.Equal("Serial", main.lblCust2.Text)
     End Sub
 
+    ' The panel's boxes are filled only when it opens; a close before that keeps the saved flags.
+    <Fact>
+    Public Sub FlagsSurviveACloseBeforeTheSettingsPanelOpens()
+        Dim flags = {"cbOverwrite_Checked", "chkEnableDetail_Checked", "chkOrganizeByConfig_Checked", "cbBeep_Checked", "cbForce1_Checked"}
+        NewHome(Settings(Folder & "config.xml").Replace("<devices>", String.Concat(flags.Select(Function(f) "<" & f & ">True</" & f & ">" & vbLf)) & "<devices>"), Config())
+        ClickOn(OpenMain().lblClose)
+        Dim saved = XDocument.Load(Folder & "settings.xml").Root
+        Assert.All(flags, Sub(f) Assert.Equal("True", saved.Element(f).Value))
+    End Sub
+
     Private Shared Sub Scan(main As frmPolarity, code As String)
         Globals.barcode = code
         GetType(frmPolarity).GetMethod("processScanResults", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing)
