@@ -26,20 +26,7 @@ Partial Public Class frmPolarity
                 Globals.gSettings.xFileName = "C:\Users\" & Globals.user & "\Documents\CybevelPolarityResults.xlsx"
             tbExcelLoc.Text = Globals.gSettings.xFileName
             tbCustomConfigLoc.Text = Globals.gSettings.ConfigFile
-            tb1.Text = Globals.gSettings.headerItems(0)
-            tb2.Text = Globals.gSettings.headerItems(1)
-            tb3.Text = Globals.gSettings.headerItems(2)
-            tb4.Text = Globals.gSettings.headerItems(3)
-            tb5.Text = Globals.gSettings.headerItems(4)
-            tb6.Text = Globals.gSettings.headerItems(5)
-            tb7.Text = Globals.gSettings.headerItems(6)
-            cbAuto1.Checked = Globals.gSettings.AutoIncrement(0)
-            cbAuto2.Checked = Globals.gSettings.AutoIncrement(1)
-            cbAuto3.Checked = Globals.gSettings.AutoIncrement(2)
-            cbAuto4.Checked = Globals.gSettings.AutoIncrement(3)
-            cbAuto5.Checked = Globals.gSettings.AutoIncrement(4)
-            cbAuto6.Checked = Globals.gSettings.AutoIncrement(5)
-            cbAuto7.Checked = Globals.gSettings.AutoIncrement(6)
+            ShowHeaderFields()
             cbOverwrite.Checked = Globals.gSettings.OverwriteHeaders
             chkEnableDetail.Checked = Globals.gSettings.eDetail
             chkOrganizeByConfig.Checked = Globals.gSettings.eOrganizeByConfig
@@ -739,6 +726,16 @@ Partial Public Class frmPolarity
         ' Text boxes and auto-increment ticks are refilled from the newly active config. Each
         ' assignment also runs the TextChanged and CheckedChanged handlers.
         Globals.gSettings.SwitchActiveHeaderConfig(cfgname)
+        ShowHeaderFields()
+        gbCust.Refresh()
+
+    End Sub
+
+    ''' <summary>
+    ''' The active configuration's field names and auto-increment ticks into tb1-tb7 and
+    ''' cbAuto1-cbAuto7.
+    ''' </summary>
+    Private Sub ShowHeaderFields()
         tb1.Text = Globals.gSettings.headerItems(0)
         tb2.Text = Globals.gSettings.headerItems(1)
         tb3.Text = Globals.gSettings.headerItems(2)
@@ -753,8 +750,6 @@ Partial Public Class frmPolarity
         cbAuto5.Checked = Globals.gSettings.AutoIncrement(4)
         cbAuto6.Checked = Globals.gSettings.AutoIncrement(5)
         cbAuto7.Checked = Globals.gSettings.AutoIncrement(6)
-        gbCust.Refresh()
-
     End Sub
 
     Private Sub cbAuto1_CheckedChanged(sender As Object, e As EventArgs) Handles cbAuto1.CheckedChanged
