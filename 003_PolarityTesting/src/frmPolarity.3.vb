@@ -436,9 +436,8 @@ Partial Public Class frmPolarity
                 For index As Integer = 0 To prmChannels - 1
 
                     Dim temp As String = resultss(index + 1).Trim()
-                    ' Once one reading is not numeric, equalLengths stays False. That fiber and
-                    ' every later one is marked FAIL, and for types A, B and C the cable is
-                    ' reported as type X.
+                    ' Once one reading is not numeric, equalLengths stays False, and for types
+                    ' A, B and C the cable is reported as type X.
                     equalLengths = If(IsNumeric(temp), equalLengths, False)
 
                     output(index) = (index + 1)
@@ -446,10 +445,6 @@ Partial Public Class frmPolarity
                     ' A non-numeric reading is stored as input 0. This is the same value a custom
                     ' pair uses for "no light expected".
                     input(index) = If(IsNumeric(temp), CInt(temp), 0)
-
-                    If Not equalLengths Then
-                        Gsettings.fiberStatus(index) = "FAIL"
-                    End If
 
                 Next
 
@@ -477,10 +472,6 @@ Partial Public Class frmPolarity
                         output(CType(resultss(iter + 1), Double) - 1) = resultss(iter + 1)
 
                         input(CType(resultss(iter + 1), Double) - 1) = If(IsNumeric(resultss(iter + 3)), CInt(resultss(iter + 3)), 0)
-
-                        If Not equalLengths Then
-                            Gsettings.fiberStatus(CType(resultss(iter + 1), Double) - 1) = "FAIL"
-                        End If
 
                     End If
                 Next
@@ -516,16 +507,10 @@ Partial Public Class frmPolarity
                     For Each pairElem As Pair In type.Pairs
                         If pairElem.XTo <> input(idx) And pairElem.XTo <> 0 Then
                             flag = False
-                            ' The loop keeps going after a mismatch so every fiber gets a PASS or
-                            ' FAIL status.
                             result = "Cable Type X"
-                            Gsettings.fiberStatus(idx) = "FAIL"
                         ElseIf pairElem.XTo = 0 And input(idx) <> 0 Then
                             flag = False
                             result = "Cable Type X"
-                            Gsettings.fiberStatus(idx) = "FAIL"
-                        Else
-                            Gsettings.fiberStatus(idx) = "PASS"
                         End If
 
                         idx += 1
@@ -547,13 +532,11 @@ Partial Public Class frmPolarity
                 For index As Integer = 0 To prmChannels - 1
 
                     ' Type A is straight through: output n must arrive at input n.
-                    Gsettings.fiberStatus(index) = "PASS"
 
                     'checks if the values of the index've been reversed or if the lengths are different.
                     If IsNumeric(input(index)) = False OrElse output(index) <> input(index) Then
 
                         result = "Cable Type X"
-                        Gsettings.fiberStatus(index) = "FAIL"
                         found = False
                         Exit For
 
@@ -573,15 +556,12 @@ Partial Public Class frmPolarity
 
                 '-----Reverse-Pairing-Check-----'
                 For index As Integer = 0 To prmChannels - 1
-                    Gsettings.fiberStatus(index) = "PASS"
-
                     ' Type B reverses the order: with 12 channels, output 1 must arrive at 12 and
                     ' output 12 at 1.
                     If IsNumeric(input(index)) = False OrElse input(index) <> CStr(prmChannels - (index)) Then
 
                         'if not type B:
                         result = "Cable Type X"
-                        Gsettings.fiberStatus(index) = "FAIL"
                         Exit For
 
                     Else
@@ -598,15 +578,11 @@ Partial Public Class frmPolarity
 
                 '-----Parallel-Pair-Check------'
                 For index As Integer = 0 To prmChannels - 1
-                    Gsettings.fiberStatus(index) = "PASS"
-
-
                     ' Type C swaps neighbours: odd output n must arrive at n + 1 and even output n
                     ' at n - 1, so 1 goes to 2 and 2 goes to 1.
                     If IsNumeric(input(index)) = False OrElse (output(index) Mod 2 = 0 AndAlso input(index) <> output(index) - 1) OrElse (output(index) Mod 2 = 1 AndAlso input(index) <> output(index) + 1) Then
 
                         result = "Cable Type X"
-                        Gsettings.fiberStatus(index) = "FAIL"
                         Exit For
 
                     Else
