@@ -212,8 +212,8 @@ Partial Public Class frmPolarity
 
                 ' The older layout holds four fields per channel, with the output at 4*i+1 and the
                 ' input at 4*i+3. The last channel needs index 4*conType-1, so 12 channels need at
-                ' least 47 entries, and (47 + 1) / 4 = 12.
-                If (resultss.Length + 1) / 4 < conType Then
+                ' least 48 entries, and 48 / 4 = 12.
+                If resultss.Length / 4 < conType Then
 
                     MsgBox("Received less data than expected. Please check that your device is connected properly.")
                     txtResult.Text = ""
@@ -375,8 +375,9 @@ Partial Public Class frmPolarity
             Finally
 
                 ' Finally also runs on Exit While and Return, so an opened port is flushed and
-                ' closed on every path out of an attempt.
-                If (n.Open) Then
+                ' closed on every path out of an attempt. n is still Nothing when the port could
+                ' not be made.
+                If n IsNot Nothing AndAlso n.Open Then
                     n.Flush()
                     n.Open = False
                 End If
@@ -720,13 +721,12 @@ Partial Public Class frmPolarity
             Next
 
 
-            ' The saved index is restored next. If the rebuilt list is shorter, that assignment
-            ' throws and the load is reported as failed.
+            ' The saved index is restored next, when the rebuilt list still reaches it.
             PopulateCustomConfigsDelete()
 
             'reset the index to current selection from before function is called
 
-            cmbCable.SelectedIndex = currCmbCableSelection
+            If currCmbCableSelection < cmbCable.Items.Count Then cmbCable.SelectedIndex = currCmbCableSelection
 
         Catch ex As Exception
 

@@ -41,9 +41,9 @@ Partial Public Class frmPolarity
             End If
 
             Try
-                ' Only a path that neither exists nor contains ".xlsx" is rejected. A missing path
-                ' containing ".xlsx" passes and is created in the loop below.
-                If Not File.Exists(gSettings.xFileName) AndAlso Not gSettings.xFileName.Contains(".xlsx") Then
+                ' A path without ".xlsx" (in any case) is rejected: the numbered names below are made
+                ' by replacing it. A missing path containing ".xlsx" is created in the loop below.
+                If gSettings.xFileName.IndexOf(".xlsx", StringComparison.OrdinalIgnoreCase) < 0 Then
                     MsgBox("Error: File path invalid. Please go to the settings tab and choose a valid filename.")
                     Exit Sub
                 End If
@@ -72,15 +72,15 @@ incrementer:
                 ' Advances xFileNum while the next numbered file exists, so writing resumes in the
                 ' newest of a consecutive run. With xFileName "log.xlsx" and filename "MPO",
                 ' number 0 is "log-MPO.xlsx" and number 2 is "log-MPO-2.xlsx".
-                If My.Computer.FileSystem.FileExists(gSettings.xFileName.Replace(".xlsx", "-" & filename & "-" & (gSettings.xFileNum + 1).ToString & ".xlsx")) Then
+                If My.Computer.FileSystem.FileExists(Replace(gSettings.xFileName, ".xlsx", "-" & filename & "-" & (gSettings.xFileNum + 1).ToString & ".xlsx", Compare:=CompareMethod.Text)) Then
                     gSettings.xFileNum += 1
                     GoTo incrementer
                 End If
                 Do Until keepGoing
                     If gSettings.xFileNum > 0 Then
-                        str = gSettings.xFileName.Replace(".xlsx", "-" & filename & "-" & gSettings.xFileNum.ToString & ".xlsx")
+                        str = Replace(gSettings.xFileName, ".xlsx", "-" & filename & "-" & gSettings.xFileNum.ToString & ".xlsx", Compare:=CompareMethod.Text)
                     Else
-                        str = gSettings.xFileName.Replace(".xlsx", "-" & filename & ".xlsx")
+                        str = Replace(gSettings.xFileName, ".xlsx", "-" & filename & ".xlsx", Compare:=CompareMethod.Text)
                     End If
                     If Not My.Computer.FileSystem.FileExists(str) Then
                         m.CreateExcelFile(str, False, sheetNames, True)
@@ -181,6 +181,8 @@ incrementer:
                             counter = counter + 1
                         End If
                     Next
+                    'further sort textboxes, so that box h goes with AutoIncrement(h) in both passes
+                    tBsep = tBsep.OrderBy(Function(b) b.Name).ToArray
                     For h = 0 To tBsep.Length - 1
                         tB = tBsep(h)
                         If tB.Enabled Then
@@ -195,8 +197,6 @@ incrementer:
                         End If
 
                     Next
-                    'further sort textboxes
-                    tBsep = tBsep.OrderBy(Function(b) b.Name).ToArray
 
                     m.SetCellValue(emptySpot, 1, Date.Now.ToString)
                     counter = 2
@@ -271,14 +271,14 @@ incrementer:
             Else
 ' Same numbering without the detail name: "log.xlsx", then "log-1.xlsx", "log-2.xlsx".
 incrementor:
-                If My.Computer.FileSystem.FileExists(gSettings.xFileName.Replace(".xlsx", "-" & (gSettings.xFileNum + 1).ToString & ".xlsx")) Then
+                If My.Computer.FileSystem.FileExists(Replace(gSettings.xFileName, ".xlsx", "-" & (gSettings.xFileNum + 1).ToString & ".xlsx", Compare:=CompareMethod.Text)) Then
                     gSettings.xFileNum += 1
                     GoTo incrementor
                 End If
                 Do Until keepGoing
                     Dim outputString As String = ""
                     If gSettings.xFileNum > 0 Then
-                        outputString = gSettings.xFileName.Replace(".xlsx", "-" & gSettings.xFileNum.ToString & ".xlsx")
+                        outputString = Replace(gSettings.xFileName, ".xlsx", "-" & gSettings.xFileNum.ToString & ".xlsx", Compare:=CompareMethod.Text)
                     Else
                         outputString = gSettings.xFileName
                     End If
@@ -367,6 +367,8 @@ incrementor:
                             counter = counter + 1
                         End If
                     Next
+                    'further sort textboxes, so that box h goes with AutoIncrement(h) in both passes
+                    tBsep = tBsep.OrderBy(Function(b) b.Name).ToArray
                     For h = 0 To tBsep.Length - 1
                         tB = tBsep(h)
                         If tB.Enabled Then
@@ -381,8 +383,6 @@ incrementor:
 
 
                     'get a value in excel form of the current data
-                    'further sort textboxes
-                    tBsep = tBsep.OrderBy(Function(b) b.Name).ToArray
 
                     s.SetCellValue(emptySpot, 1, Date.Now.ToString)
                     counter = 2

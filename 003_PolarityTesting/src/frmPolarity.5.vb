@@ -192,11 +192,12 @@ Partial Public Class frmPolarity
 
                 xml.Load(Globals.gSettings.ConfigFile)
                 ' Every type element with this name attribute is removed, and the file is saved
-                ' after each removal.
-                nodeList = xml.SelectNodes("//type[@name='" & cmbDelete.SelectedItem & "']")
+                ' after each removal. The name is compared here, not put into the query, so a
+                ' quote in it cannot break the query.
+                nodeList = xml.SelectNodes("//type")
 
-                For Each testNode As XmlNode In nodeList
-                    If testNode IsNot Nothing Then
+                For Each testNode As XmlNode In nodeList.Cast(Of XmlNode).ToList()
+                    If testNode IsNot Nothing AndAlso testNode.Attributes("name")?.Value = CStr(cmbDelete.SelectedItem) Then
                         testNode.ParentNode.RemoveChild(testNode)
                         xml.Save(Globals.gSettings.ConfigFile)
                     End If
@@ -560,10 +561,10 @@ Partial Public Class frmPolarity
 
             ' Only PT5 units have their laser lit before the brightest-laser reading.
             If TypeOf (findUnit(i + 1)) Is PT5 Then
-                findUnit(i + 1).Vfl(i + 1)
+                findUnit(i + 1).Vfl(DetermineDetectorIndexOnUnit(i + 1))
                 Thread.Sleep(10)
             End If
-            res(i) = findUnit(i + 1).FindBrightestLaser(i + 1)
+            res(i) = findUnit(i + 1).FindBrightestLaser(DetermineDetectorIndexOnUnit(i + 1))
 
             ' Callers always get a number string, never empty or null.
             If String.IsNullOrEmpty(res(i)) Then res(i) = "0" 'fix for "NDThr not found"

@@ -59,14 +59,16 @@ Partial Public Class frmPolarity
         If customConnectionList.Length > 0 AndAlso cmbCable.SelectedIndex > 2 Then
             Dim row = CType(sender, DataGridView).GetCellDisplayRectangle(1, e.RowIndex, True)
             Dim descriptionText = customConnectionList(e.RowIndex)
-            Dim textSize = e.Graphics.MeasureString(descriptionText, Font)
             Dim rowColor As Color = Color.FromArgb(0, 100, 80)
-            Dim textBrush = New SolidBrush(rowColor)
-            If e.RowIndex < dgvResult.RowCount Then
-                ' The text is right-aligned 20 px inside column 1. For a cell at X 100 that is 200
-                ' wide, text 60 wide starts at 220 and ends at 280.
-                e.Graphics.DrawString(descriptionText, New Font("Segoe UI", 7), textBrush, row.X + row.Size.Width - 20 - textSize.Width, e.RowBounds.Location.Y)
-            End If
+            ' The brush and font are released after each row's paint.
+            Using textBrush = New SolidBrush(rowColor), textFont As New Font("Segoe UI", 7)
+                Dim textSize = e.Graphics.MeasureString(descriptionText, textFont)
+                If e.RowIndex < dgvResult.RowCount Then
+                    ' The text is right-aligned 20 px inside column 1. For a cell at X 100 that is
+                    ' 200 wide, text 60 wide starts at 220 and ends at 280.
+                    e.Graphics.DrawString(descriptionText, textFont, textBrush, row.X + row.Size.Width - 20 - textSize.Width, e.RowBounds.Location.Y)
+                End If
+            End Using
         End If
     End Sub
     Private Sub tbCustomConfigLoc_Leave(sender As Object, e As EventArgs) Handles tbCustomConfigLoc.Leave
@@ -149,9 +151,13 @@ Partial Public Class frmPolarity
     End Sub
 
     Private Sub HandleScanTimeElapsed(ByVal state As Object)
-        ' This runs on a thread-pool thread, so the screen is touched only through Invoke. Invoke
-        ' waits for processing to finish before the barcode is cleared below. A single character
-        ' is dropped as a stray keystroke.
+        ' The timer calls this on a thread-pool thread, which hands the call to the screen's
+        ' thread, so reading and clearing the barcode cannot interleave with KeyPress adding to
+        ' it. A single character is dropped as a stray keystroke.
+        If InvokeRequired Then
+            Me.Invoke(New TimerCallback(AddressOf HandleScanTimeElapsed), state)
+            Return
+        End If
         If Not barcode Is Nothing AndAlso barcode.Length > 1 Then
             ' When codeConfig is set, the scan is only copied into the barcode configuration
             ' dialog and the headers are not filled.
@@ -258,7 +264,8 @@ Partial Public Class frmPolarity
         Next
         If Not gSettings.ActiveHeaderConfig.testType Is Nothing Then
             Try
-                cmbCable.SelectedItem = gSettings.ActiveHeaderConfig.testType
+                ' Items(-1) throws for a test type that the list does not hold.
+                cmbCable.SelectedItem = cmbCable.Items(cmbCable.Items.IndexOf(gSettings.ActiveHeaderConfig.testType))
             Catch ex As Exception
                 MsgBox("Cable type " & gSettings.ActiveHeaderConfig.testType & " cannot be used with this device. Please modify the header configuration.")
                 ' Leaving here skips filling the fields and the automatic run.

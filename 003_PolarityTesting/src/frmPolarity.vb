@@ -189,7 +189,7 @@ Partial Public Class frmPolarity
             ' origin.
             Try
                 px = m.LParam.ToInt64 And &HFFFF
-                py = (m.LParam.ToInt64 And &HFFFF0000L) + &H10
+                py = (m.LParam.ToInt64 And &HFFFF0000L) >> &H10
             Catch ex As Exception
             End Try
             Dim pc As Point = Me.PointToClient(New Point(px, py))

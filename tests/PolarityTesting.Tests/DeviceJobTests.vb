@@ -200,6 +200,16 @@ Public Class DeviceJobTests
         End Using
     End Sub
 
+    ' Discover over two stacked units lights each fibre on its own unit: fibres 13-24 are the
+    ' second unit's 1-12.
+    <Fact>
+    Public Sub DiscoverOverStackedUnitsLightsEachUnitsOwnFibres()
+        Using New Sim("--unit", "pt5:12:2.70:tcp=127.0.0.1:6230:pty=/dev/ttyS_COM26", "--unit", "pt5:12:2.70:tcp=127.0.0.1:6231:pty=/dev/ttyS_COM27", "--cable", "A")
+            Dim main = Window("/dev/ttyS_COM26", "/dev/ttyS_COM27")
+            Assert.Equal(Enumerable.Range(1, 12).Concat(Enumerable.Range(1, 12)).Select(Function(i) i.ToString()), CType(main.Discover(24), String()))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ClosingTurnsLasersOffAndSavesTheDevices()
         Using sim As New Sim("--unit", "pt5:12:2.20:tcp=127.0.0.1:6228:pty=/dev/ttyS_COM25", "--unit", "pt1:12:1.3.8:tcp=127.0.0.1:6229")

@@ -30,6 +30,19 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ' A results file whose extension is in upper case takes the rows as one in lower case does.
+    <Fact>
+    Public Sub UpperCaseExtensionTakesTheRows()
+        Using New Sim("--unit", Pt5("2.20"), "--cable", "A")
+            Dim main = Start(extra:=Book)
+            RunTest(main, "Cable Type A")
+            IO.File.Move("results.xlsx", "results.XLSX")
+            gSettings.xFileName = "results.XLSX"
+            RunTest(main, "Cable Type A")
+            Assert.Equal({"PASS", "Cable Type A"}, Row("results.XLSX", 3, 10).Skip(8))
+        End Using
+    End Sub
+
     ' The detailed file is named by fibre count or by cable type and holds each fibre's status,
     ' output and input in three blocks of 12 columns from L on.
     <Theory>

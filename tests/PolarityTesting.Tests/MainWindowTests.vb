@@ -20,4 +20,20 @@ Public Class MainWindowTests
         Dim settings = XDocument.Load(Folder & "settings.xml")
         Assert.Equal(Folder & "config.xml", settings.Root.Element("ConfigFile").Value)
     End Sub
+
+    ' Job P13: the borderless window's bottom-right 16 pixels answer the hit test as its resize
+    ' corner, and a point above them does not.
+    <Fact>
+    Public Sub BottomRightCornerIsTheResizeCorner()
+        NewHome()
+        Dim main = OpenMain()
+        Dim hitTest = Function(x As Integer, y As Integer)
+                          Dim p = main.PointToScreen(New Drawing.Point(x, y))
+                          Dim args As Object() = {Message.Create(main.Handle, &H84, IntPtr.Zero, New IntPtr(p.Y << 16 Or p.X))}
+                          GetType(frmPolarity).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, args)
+                          Return CType(args(0), Message).Result.ToInt32()
+                      End Function
+        Assert.Equal(17, hitTest(main.Width - 4, main.Height - 4))
+        Assert.NotEqual(17, hitTest(main.Width - 4, main.Height - 40))
+    End Sub
 End Class

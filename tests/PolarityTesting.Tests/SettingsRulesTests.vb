@@ -112,6 +112,22 @@ Public Class SettingsRulesTests
         Assert.Equal("Serial", main.lblCust2.Text)
     End Sub
 
+    ' A configuration whose cable type the list lacks is refused: the boxes stay empty and the
+    ' cable stays as it was.
+    <Fact>
+    Public Sub ScannedCodeOfAConfigurationWithAnUnknownCableTypeFillsNothing()
+        NewHome(Settings(Folder & "config.xml").Replace("<devices>",
+            "<headerconfigs activeheader=""Z""><headers name=""Z"" barcodelength=""0"" configid=""ZZ"" testtype=""Cable Type Z"">" & vbLf &
+            String.Concat(Enumerable.Range(0, 7).Select(Function(i) "<field name=""F" & i & """ startindex=""0"" endindex=""2"">False</field>" & vbLf)) &
+            "</headers></headerconfigs>" & vbLf & "<devices>"), Config())
+        Dim main = OpenMain()
+
+        Scan(main, "ZZ1234")
+
+        Assert.Equal("", main.tbCust1.Text)
+        Assert.Equal("Cable Type A", main.cmbCable.SelectedItem)
+    End Sub
+
     ' The panel's boxes are filled only when it opens; a close before that keeps the saved flags.
     <Fact>
     Public Sub FlagsSurviveACloseBeforeTheSettingsPanelOpens()
