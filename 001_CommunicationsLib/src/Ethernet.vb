@@ -191,9 +191,11 @@ Public Class Ethernet
                             Listener = New Socket(localEP.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
                             Listener.Bind(localEP)
                             ' The backlog is one. Accept blocks with no timeout until a peer
-                            ' connects. Only the accepted socket is kept.
+                            ' connects. Only the accepted socket is kept; the listener is closed.
                             Listener.Listen(1)
                             tcp = Listener.Accept()
+                            Listener.Close()
+                            tcp.ReceiveTimeout = Me.ReadTimeout
                         End If
 
 
@@ -201,12 +203,14 @@ Public Class Ethernet
                             Throw New Exception("Timeout while opening connection")
                         End If
                     Catch ex As Exception
-                        Listener = Nothing
+                        If Listener IsNot Nothing Then Listener.Close()
+                        If tcp IsNot Nothing Then tcp.Close()
                         tcp = Nothing
                         Throw ex
                     End Try
                 Else
                     tcp.Disconnect(False)
+                    tcp.Close()
                     tcp = Nothing
                 End If
             End If
@@ -262,10 +266,12 @@ Public Class Ethernet
                         System.Array.Clear(bytes, 0, bytes.Length)
                     End If
 
-                    ' The byte count returned by Receive is ignored. Zero bytes are skipped
-                    ' instead, so NUL characters never reach the response. Each byte becomes one
-                    ' char with no decoding.
-                    tcp.Receive(bytes, 0, bytes.Length, SocketFlags.Partial)
+                    ' Zero bytes are skipped, so NUL characters never reach the response. Each
+                    ' byte becomes one char with no decoding. A receive of nothing means the peer
+                    ' closed, so a termination character can no longer come.
+                    If tcp.Receive(bytes, 0, bytes.Length, SocketFlags.Partial) = 0 AndAlso TerminationCharacter <> Nothing Then
+                        Throw New Exception("Connection closed by the remote host")
+                    End If
                     numTimes += 1
                     For i As Integer = 0 To bytes.Length - 1
                         If bytes(i) <> Nothing Then
@@ -285,8 +291,9 @@ Public Class Ethernet
 
                         ' Everything after the last character in ValidChars is removed. For
                         ' example, "1.23,V" followed by CR LF becomes "1.23,V". If the text has no
-                        ' valid character, the result is an empty string.
-                        If readableOnly Then resp = resp.Substring(0, resp.LastIndexOfAny(Me.readchars) + 1)
+                        ' valid character, the result is an empty string. Without a termination
+                        ' character more may follow, so the trim waits until the read ends.
+                        If readableOnly AndAlso TerminationCharacter <> Nothing Then resp = resp.Substring(0, resp.LastIndexOfAny(Me.readchars) + 1)
                         If TerminationCharacter = Nothing Then
                             ' The read waits EOMDelay ms before checking for more data. It stops
                             ' when nothing is pending, or after the sixth receive even if data is
@@ -302,8 +309,6 @@ Public Class Ethernet
                         ElseIf resp <> String.Empty Then
                             Exit Do
                         End If
-                    Else
-                        If readableOnly Then resp = resp.Substring(0, resp.LastIndexOfAny(Me.readchars) + 1)
                     End If
 
                 Catch ex As Exception
@@ -317,6 +322,7 @@ Public Class Ethernet
                     End If
                 End Try
             Loop
+            If readableOnly AndAlso TerminationCharacter = Nothing Then resp = resp.Substring(0, resp.LastIndexOfAny(Me.readchars) + 1)
         Else
             ' Unlike Write and RawRead, reading while closed does not throw. It returns an empty
             ' string and sets CommError.
@@ -370,10 +376,10 @@ Public Class Ethernet
             Try
                 tcp.Send(bytes, bytes.Length, SocketFlags.Partial)
             Catch ex As Exception
-                Me.CommError = New System.Net.Sockets.SocketException().Message
                 ' A failed send closes the connection before the exception is rethrown, so callers
                 ' must reopen it.
                 Me.Open = False
+                Me.CommError = ex.Message
                 Throw ex
             End Try
         Else
@@ -388,8 +394,8 @@ Public Class Ethernet
             Try
                 tcp.Send(buffer, buffer.Length, SocketFlags.Partial)
             Catch ex As Exception
-                Me.CommError = New System.Net.Sockets.SocketException().Message
                 Me.Open = False
+                Me.CommError = ex.Message
                 Throw ex
             End Try
         Else

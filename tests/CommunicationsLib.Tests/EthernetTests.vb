@@ -42,22 +42,75 @@ Public Class EthernetTests
     Public Sub ListenModeAcceptsOnePeer()
         Dim port As Integer = FreePort()
         Dim eth As New Ethernet("127.0.0.1", port, True)
-        Dim opening = StartPeer(Sub() eth.Open = True)
-        Dim client As New TcpClient()
-        For i As Integer = 1 To 50
-            Try
-                client.Connect(IPAddress.Loopback, port)
-                Exit For
-            Catch ex As SocketException
-                System.Threading.Thread.Sleep(100)
-            End Try
+        eth.ReadTimeout = 300
+        ' The second round opens the same port again after the first is closed.
+        For round As Integer = 1 To 2
+            Dim client As New TcpClient()
+            Dim connecting = StartPeer(Sub()
+                                           For i As Integer = 1 To 50
+                                               Try
+                                                   client.Connect(IPAddress.Loopback, port)
+                                                   Exit For
+                                               Catch ex As SocketException
+                                                   System.Threading.Thread.Sleep(100)
+                                               End Try
+                                           Next
+                                       End Sub)
+            eth.Open = True
+            Assert.True(connecting.Join(5000))
+            Send(client, "hello" & vbCrLf)
+            Assert.Equal("hello", eth.Read(True))
+            eth.Write("ok")
+            Assert.Equal("ok", Receive(client, 2))
+            ' No reply: the read times out after ReadTimeout.
+            Assert.Equal(GetType(SocketException), ReadEnds(eth))
+            eth.Open = False
+            client.Close()
         Next
-        Assert.True(opening.Join(5000))
-        Send(client, "hello" & vbCrLf)
-        Assert.Equal("hello", eth.Read(True))
-        eth.Write("ok")
-        Assert.Equal("ok", Receive(client, 2))
-        eth.Open = False
-        client.Close()
     End Sub
+
+    <Fact>
+    Public Sub ReadableReadKeepsAPointSplitAcrossReceives()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim eth As New Ethernet("127.0.0.1", PortOf(listener))
+        eth.ReadTimeout = 1000
+        eth.EOMDelay = 300
+        eth.Open = True
+        Using peer As TcpClient = listener.AcceptTcpClient()
+            ' With and without a termination character, "1." arrives first and the rest later.
+            For Each term As Char In {vbLf, Nothing}
+                eth.TerminationCharacter = term
+                Send(peer, "1.")
+                StartPeer(Sub()
+                              System.Threading.Thread.Sleep(100)
+                              Send(peer, "23,V" & vbCrLf)
+                          End Sub)
+                Assert.Equal("1.23,V", eth.Read(True))
+            Next
+            ' A peer that closes before the termination character ends the read with an error.
+            eth.TerminationCharacter = vbLf
+            Send(peer, "cut")
+            peer.Close()
+            Assert.Equal(GetType(Exception), ReadEnds(eth))
+        End Using
+        eth.Open = False
+        listener.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' The type of the exception that ends a Read, or Nothing if the Read is still going after 3 s.
+    ''' </summary>
+    Private Function ReadEnds(eth As Ethernet) As Type
+        Dim ended As Type = Nothing
+        Dim reading = StartPeer(Sub()
+                                    Try
+                                        eth.Read(True)
+                                    Catch ex As Exception
+                                        ended = ex.GetType()
+                                    End Try
+                                End Sub)
+        reading.Join(3000)
+        Return ended
+    End Function
 End Class
