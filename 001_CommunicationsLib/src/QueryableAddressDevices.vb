@@ -216,13 +216,13 @@
                 CtrlBoard.SendInterfaceClear()
                 Try
                     Dim tmp_result = CtrlBoard.FindListeners
+                    ' Initialize Board complete .
+                    BoardInUse = True
                 Catch ex As Exception
                     CtrlBoard.Dispose()
                     CtrlBoard = Nothing
                     BoardInUse = False
                 End Try
-                ' Initialize Board complete .
-                BoardInUse = True
             Catch ex As Exception
                 BoardInUse = False
             End Try
@@ -370,9 +370,11 @@ End Class
 
             If value Then
                 ' The session is kept only if it is an INSTR resource; the stored timeout is
-                ' applied after opening.
+                ' applied after opening. A session already open is closed first.
+                If visa IsNot Nothing Then visa.Dispose()
                 visa = Ivi.Visa.GlobalResourceManager.Open(addr)
                 If Not visa.ResourceClass = "INSTR" Then
+                    visa.Dispose()
                     Throw New Exception("Opening " & addr & " failed.")
                 End If
                 isOpen = True

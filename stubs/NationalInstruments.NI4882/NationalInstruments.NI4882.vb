@@ -2,6 +2,7 @@
 ' on this machine. The environment variable GPIB_LISTENERS lists them as "PAD=127.0.0.1:PORT;PAD2=...".
 ' A listener is present when its peer accepts a connection. Write sends the text (a LF is added if
 ' missing, standing in for EOI); ReadString returns what arrives up to a LF or a short quiet gap.
+' With GPIB_NO_NDAC set the board cannot watch the NDAC line, so FindListeners fails (ECAP).
 Imports System.Net
 Imports System.Net.Sockets
 
@@ -73,6 +74,7 @@ Namespace NationalInstruments.NI4882
         End Sub
 
         Public Function FindListeners() As AddressCollection
+            If Environment.GetEnvironmentVariable("GPIB_NO_NDAC") IsNot Nothing Then Throw New InvalidOperationException("ECAP: the board cannot monitor NDAC")
             Dim found As New AddressCollection()
             For Each pad As Byte In peers.Keys.OrderBy(Function(p) p)
                 If Link(pad) IsNot Nothing Then found.Add(New Address(pad))

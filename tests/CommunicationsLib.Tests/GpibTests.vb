@@ -107,4 +107,18 @@ Public Class GpibTests
         g2.Address = "0"
         Assert.Equal("Invalid Address", g2.CommError)
     End Sub
+
+    <Fact>
+    Public Sub BoardWhoseListenerScanFailsIsNotInUse()
+        Environment.SetEnvironmentVariable("GPIB_NO_NDAC", "1")
+        Try
+            Dim g As New GPIBIO() ' forces a fresh board, whose listener scan fails
+            Assert.False(g.Open)
+            g.Address = "5"
+            Assert.False(g.Connected)
+            Assert.Equal(String.Empty, g.Read(True))
+        Finally
+            Environment.SetEnvironmentVariable("GPIB_NO_NDAC", Nothing)
+        End Try
+    End Sub
 End Class
