@@ -187,11 +187,10 @@ Public Class Excel
                     'Copy sheet to new workbook
                     For Each cTempCell As Cell In wsPart.Worksheet.Descendants(Of Cell)
                         Dim sCellRef As String = cTempCell.CellReference.ToString
-                        ' The column is read from the first character only and the row from the
-                        ' rest, so references are expected to have a one-letter column: "C7" gives
-                        ' x = 3, y = 7.
-                        Dim iX As Integer = ColumnNameToIndex(sCellRef.Chars(0))
-                        Dim iY As Integer = CInt(sCellRef.Substring(1))
+                        ' The column comes from the letters and the row from the digits: "AB7" gives
+                        ' x = 28, y = 7.
+                        Dim iX As Integer = ColumnNameToIndex(sCellRef)
+                        Dim iY As Integer = GetRowIndex(sCellRef)
                         Dim CellValue As String = cTempCell.InnerText
                         Dim styleIndex As UInt32Value = cTempCell.StyleIndex
 
@@ -295,10 +294,10 @@ Public Class Excel
                 'Add data from one sheet to another
                 For Each oCell As Cell In wsPart.Worksheet.Descendants(Of Cell)
                     Dim sCellRef As String = oCell.CellReference.ToString
-                    ' Same parsing as in mergeSpreadsheets: one-letter column from the first
-                    ' character, row from the rest.
-                    Dim iX As Integer = ColumnNameToIndex(sCellRef.Chars(0))
-                    Dim iY As Integer = CInt(sCellRef.Substring(1))
+                    ' Same parsing as in mergeSpreadsheets: column from the letters, row from the
+                    ' digits.
+                    Dim iX As Integer = ColumnNameToIndex(sCellRef)
+                    Dim iY As Integer = GetRowIndex(sCellRef)
                     Dim CellValue As String = oCell.InnerText
                     Dim styleIndex As UInt32Value = oCell.StyleIndex
 
@@ -1046,9 +1045,15 @@ Public Class Excel
             Throw ex
         End Try
 
-        xlsDoc = Packaging.SpreadsheetDocument.Open(xlsFS, True, OpenSettings)
-        xlsBookPart = xlsDoc.WorkbookPart
-        xlsBook = xlsDoc.WorkbookPart.Workbook
+        Try
+            xlsDoc = Packaging.SpreadsheetDocument.Open(xlsFS, True, OpenSettings)
+            xlsBookPart = xlsDoc.WorkbookPart
+            xlsBook = xlsDoc.WorkbookPart.Workbook
+        Catch
+            ' A file that is not a spreadsheet package is not left locked.
+            xlsFS.Close()
+            Throw
+        End Try
         strFileName = filename
         If Not xlsBook Is Nothing Then
             ' Replaces any existing calculation properties with automatic calculation.
@@ -1112,7 +1117,7 @@ Public Class Excel
 
         '  Create the NumberingFormat instances for the built-in number formats
         Dim numberingFormat As NumberingFormat
-        Dim builtinFormatCodes As String() = {"General", "0", "0.00", "#.##0", "#,##0.00", _
+        Dim builtinFormatCodes As String() = {"General", "0", "0.00", "#,##0", "#,##0.00", _
          "0%", "0.00%", "0.00E+00", "# ?/?", "# ??/??", "mm-dd-yy", _
          "d-mmm-yy", "d-mmm", "mmm-yy", "h:mm AM/PM", "h:mm:ss AM/PM", _
          "h:mm", "h:mm:ss", "m/d/yy h:mm", "#,##0 ;(#,##0)", _
@@ -1346,7 +1351,7 @@ Public Class Excel
             If Not hex.Indexed Is Nothing Then
                 ' Indexed colours are looked up in the stylesheet's own IndexedColors list, so
                 ' that list must exist for indexed fills.
-                colour = CInt(CType(stylesheet.Colors.IndexedColors.ChildElements.ElementAt(CInt(hex.Indexed.Value)), RgbColor).Rgb.Value)
+                colour = Convert.ToInt32(CType(stylesheet.Colors.IndexedColors.ChildElements.ElementAt(CInt(hex.Indexed.Value)), RgbColor).Rgb.Value, 16)
             ElseIf Not hex.Rgb Is Nothing Then
                 colour = Convert.ToInt32(hex.Rgb, 16)
             End If
@@ -1374,9 +1379,9 @@ Public Class Excel
             Dim fillstyle As OpenXmlElement = stylesheet.Fills.Elements().ElementAt(CInt(fillID.Value))
             Dim newfillstyle As Fill = CType(fillstyle.Clone, Fill)
 
-            If newfillstyle.PatternFill.ForegroundColor Is Nothing Then
-                newfillstyle.PatternFill.ForegroundColor = New ForegroundColor()
-            End If
+            ' The cloned fill's foreground colour is replaced whole, so an indexed or theme colour
+            ' (and its tint) left on it cannot outrank the new RGB value.
+            newfillstyle.PatternFill.ForegroundColor = New ForegroundColor()
             ' Hex gives upper-case digits without leading zeros. Hex(-65536) is "FFFF0000", which
             ' matches what the getter returns, while Hex(255) is just "FF".
             newfillstyle.PatternFill.ForegroundColor.Rgb = Hex(value)
@@ -1384,13 +1389,14 @@ Public Class Excel
             Dim foundmultiplefill As Boolean = False
             Dim pre As Integer = 0
             ' When a fill with the same foreground colour is found, pre is its position in Fills.
-            ' Fills without a foreground colour still count towards that position. Indexed colours
-            ' are converted with convertRGB before comparing.
+            ' Fills without a foreground colour or without an RGB value (a theme colour) still
+            ' count towards that position. Indexed colours are converted with convertRGB before
+            ' comparing.
             For Each fillstyle1 As Fill In stylesheet.Fills.Cast(Of Fill)()
                 If Not fillstyle1.PatternFill.ForegroundColor Is Nothing Then
                     Dim fillcolor As ForegroundColor = convertRGB(fillstyle1.PatternFill.ForegroundColor)
 
-                    If fillcolor.Rgb.Value = newfillstyle.PatternFill.ForegroundColor.Rgb.Value Then
+                    If fillcolor.Rgb IsNot Nothing AndAlso fillcolor.Rgb.Value = newfillstyle.PatternFill.ForegroundColor.Rgb.Value Then
                         foundmultiplefill = True
                         Exit For
                     Else
@@ -1477,6 +1483,9 @@ Public Class Excel
     Sub MergeTwoCells(ByRef sheet As Integer, cell1Name As String, cell2Name As String)
         sheetIndex = sheet
         Dim worksheet As Worksheet = xlsWorksheetListNew(sheetIndex)
+        ' The corner cells are added outside the write cache, so the cache is rebuilt on the next
+        ' cached write instead of adding a second row or cell for them.
+        ClearCache()
         CreateSpreadsheetCellIfNotExist(worksheet, cell1Name)
         CreateSpreadsheetCellIfNotExist(worksheet, cell2Name)
         Dim mergeCell As MergeCell
@@ -1486,8 +1495,8 @@ Public Class Excel
             mergeCells = worksheet.Elements(Of MergeCells).First()
         Else
             mergeCells = New MergeCells()
-            If CType(worksheet.Elements(Of CustomSheetView), IEnumerable(Of CustomSheetView)).Count > 0 Then ' CustomSheetView must go after AutoFilter and before DataConsolidate
-                worksheet.InsertAfter(mergeCells, worksheet.Elements(Of CustomSheetView).First())
+            If CType(worksheet.Elements(Of CustomSheetViews), IEnumerable(Of CustomSheetViews)).Count > 0 Then ' CustomSheetViews must go after DataConsolidate and right before MergeCells
+                worksheet.InsertAfter(mergeCells, worksheet.Elements(Of CustomSheetViews).First())
             ElseIf CType(worksheet.Elements(Of DataConsolidate), IEnumerable(Of DataConsolidate)).Count > 0 Then ' DataConsilidate must go after SortState and before HylinkCollection
                 worksheet.InsertAfter(mergeCells, worksheet.Elements(Of DataConsolidate).First())
             ElseIf CType(worksheet.Elements(Of SortState), IEnumerable(Of SortState)).Count > 0 Then ' SortState must go after AutoFilter and before DataConsolidate
@@ -1606,6 +1615,8 @@ Public Class Excel
                 index = xlsSheetListNew.IndexOf(sheetToRemove)
             End If
         End If
+        ' The sheets after this one move up a place, so the write cache no longer matches them.
+        ClearCache()
         xlsSheetListNew.RemoveAt(index)
         xlsSheetDataListNew.RemoveAt(index)
         xlsWorksheetListNew.RemoveAt(index)

@@ -156,9 +156,15 @@ Public Class ExcelTests
         Assert.Equal({"Sequence", "Results", "Extra"}, x.getSheetNames())
         Assert.Equal(3, x.getNumSheets())
         Assert.Equal("in Extra", x.getCellValue(x.getSheetIndex("Extra") + 1, 1, 1))
+        ' With the write cache on, a write after a removal goes to the sheet now at that place.
+        x.UseCacheForWrites = True
+        x.SetCellValue(2, 1, 1, "in Results")
         x.removeSheet(, 0)
+        x.SetCellValue(2, 1, 2, "after removal")
         Reopen(x)
         Assert.Equal({"Results", "Extra"}, x.GetSheetList())
+        Assert.Equal({"in Results", Nothing}, RowOf(x, 1, 1, 2))
+        Assert.Equal({"in Extra", "after removal"}, RowOf(x, 2, 1, 2))
         x.terminate()
     End Sub
 
@@ -230,17 +236,52 @@ Public Class ExcelTests
     End Sub
 
     <Fact>
+    Public Sub FillColourOverIndexedAndThemeFills()
+        ' A1 gets a fill with indexed colour 1 of the workbook's palette, B1 one with theme colour 4.
+        Dim x As New Excel()
+        x.OpenExcelFile(Styled("i.xlsx"))
+        Dim ss = x.Document.WorkbookPart.WorkbookStylesPart.Stylesheet
+        ss.Colors = New Colors(New IndexedColors(New RgbColor() With {.Rgb = "FF000000"}, New RgbColor() With {.Rgb = "FF0000FF"}))
+        ss.Fills.Append(New Fill(New PatternFill(New ForegroundColor() With {.Indexed = 1UI}) With {.PatternType = PatternValues.Solid}),
+                        New Fill(New PatternFill(New ForegroundColor() With {.Theme = 4UI}) With {.PatternType = PatternValues.Solid}))
+        Dim n = ss.CellFormats.Count.Value
+        ss.CellFormats.Append(New CellFormat() With {.FormatId = 0UI, .FontId = 0UI, .FillId = 2UI, .BorderId = 0UI, .NumberFormatId = 0UI}, New CellFormat() With {.FormatId = 0UI, .FontId = 0UI, .FillId = 3UI, .BorderId = 0UI, .NumberFormatId = 0UI})
+        ss.CellFormats.Count = n + 2UI
+        Dim cells = x.getSheetData(0).Descendants(Of Cell)().ToDictionary(Function(c) c.CellReference.Value)
+        cells("A1").StyleIndex = n
+        cells("B1").StyleIndex = n + 1UI
+        Assert.Equal(&HFF0000FF, x.cellColour(1, 1))
+        x.cellColour(1, 1) = &HFF00FF00
+        x.cellColour(1, 2) = &HFFFF0000
+        Reopen(x)
+        Assert.Equal({&HFF00FF00, &HFFFF0000}, {x.cellColour(1, 1), x.cellColour(1, 2)})
+        ' The new fills hold the RGB colour alone, so no palette or theme colour outranks it.
+        Dim fills = x.Document.WorkbookPart.WorkbookStylesPart.Stylesheet.Fills.Elements(Of Fill)().Skip(4)
+        Assert.Equal({"rgb", "rgb"}, fills.Select(Function(fl) String.Join(" ", fl.PatternFill.ForegroundColor.GetAttributes().Select(Function(a) a.LocalName))))
+        x.terminate()
+    End Sub
+
+    <Fact>
     Public Sub MergeTwoCells()
-        Dim x = Created("m.xlsx", "A", "B")
+        Dim x = Created("m.xlsx", "A", "B", "C")
         x.SetCellValue(1, 1, "title")
         x.MergeTwoCells(2, "A1", "C2")
         x.MergeTwoCells(2, "B4", "D4")
+        ' Sheet C has custom views, and the write cache knows only row 1 when row 2 is merged.
+        x.UseCacheForWrites = True
+        x.SetCellValue(3, 1, 1, "a")
+        x.getWorksheet(2).AppendChild(New CustomSheetViews(New CustomSheetView() With {.Guid = "{00000000-0000-0000-0000-000000000001}"}))
+        x.MergeTwoCells(3, "A2", "B2")
+        x.SetCellValue(3, 2, 1, "merged")
         Reopen(x)
         Dim ws = x.getWorksheet(1)
         Assert.Equal({"A1:C2", "B4:D4"}, ws.Descendants(Of MergeCell)().Select(Function(m) m.Reference.Value))
         Assert.IsType(Of SheetData)(ws.Elements(Of MergeCells)().Single().PreviousSibling())
         Assert.Equal({"A1", "C2", "B4", "D4"}, ws.Descendants(Of Cell)().Select(Function(c) c.CellReference.Value))
         Assert.Empty(x.getWorksheet(0).Descendants(Of MergeCell)())
+        Assert.IsType(Of CustomSheetViews)(x.getWorksheet(2).Elements(Of MergeCells)().Single().PreviousSibling())
+        Assert.Equal({"1", "2"}, x.getSheetData(2).Elements(Of Row)().Select(Function(r) r.RowIndex.Value.ToString()))
+        Assert.Equal("merged", x.getCellValue(3, 1, 2))
         x.terminate()
     End Sub
 
@@ -253,6 +294,7 @@ Public Class ExcelTests
         t.addSheet("Results", 1)
         t.SetCellValue(2, 1, 1, "template results")
         t.SetCellValue(1, 1, 4, True)
+        t.SetCellValue(1, 2, 27, "in AA")
         x.mergeSpreadsheets(t)
         t.terminate()
         Reopen(x)
@@ -260,6 +302,7 @@ Public Class ExcelTests
         Assert.Equal({"Sequence", "Results", "styled"}, x.getSheetNames())
         Assert.Equal({"Name", "Value", "Flag", "TRUE"}, RowOf(x, 3, 1, 4))
         Assert.Equal({"alpha", "1.5", "TRUE"}, RowOf(x, 3, 2, 3))
+        Assert.Equal("in AA", x.getCellValue(3, 27, 2))
         Assert.Equal("@", x(2, 3))
         Assert.Equal("B2+B3", x.getSheetData(2).Descendants(Of CellFormula)().Single().Text)
         Assert.Null(x.getCellValue(2, 1, 1))
@@ -276,6 +319,7 @@ Public Class ExcelTests
         x.SetCellValue(2, 3, 1, "new")
         x.SetCellValue(2, 3, 2, CObj(9))
         x.SetCellValue(2, 3, 4, "=B3*2")
+        x.SetCellValue(2, 3, 27, "in AA")
         x.SaveExcelFile()
         Dim t As New Excel()
         t.OpenExcelFile(Styled("tc.xlsx"))
@@ -287,6 +331,7 @@ Public Class ExcelTests
         Assert.Equal({"styled", "Results"}, target.getSheetNames())
         Assert.Equal({"Name", "Value", "Flag"}, RowOf(target, 1, 1, 3))
         Assert.Equal({"new", "9", "FALSE"}, RowOf(target, 1, 3, 3))
+        Assert.Equal("in AA", target.getCellValue(1, 27, 3))
         Assert.Equal("res", target.getCellValue(2, 1, 1))
         Assert.Equal({"B2+B3", "B3*2"}, target.getSheetData(0).Descendants(Of CellFormula)().Select(Function(f) f.Text).OrderBy(Function(s) s))
         target.terminate()
