@@ -21,7 +21,8 @@ Public Class CustomConfigScalable
 
     ''' <summary>
     ''' This also runs on LostFocus, and through KeyUp on Enter, so a typed count is committed.
-    ''' Non-numeric text is ignored, and a typed number is added to the list so it can be selected.
+    ''' Text that is not a number above 0 is ignored, and a typed number is added to the list so it
+    ''' can be selected.
     ''' </summary>
     Private Sub cmbNumberFibers_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbNumberFibers.SelectedIndexChanged, cmbNumberFibers.LostFocus
         If cmbNumberFibers.SelectedIndex <> -1 Then
@@ -30,7 +31,7 @@ Public Class CustomConfigScalable
         ElseIf cmbNumberFibers.Text <> "" Then
             Dim temp As String = cmbNumberFibers.Text
             Dim tempnum As Integer = 0
-            If Integer.TryParse(temp, tempnum) Then
+            If Integer.TryParse(temp, tempnum) AndAlso tempnum > 0 Then
                 If Not cmbNumberFibers.Items.Contains(temp) Then
                     cmbNumberFibers.Items.Add(temp)
                 End If
@@ -286,8 +287,9 @@ Public Class CustomConfigScalable
                 Dim configFile As XmlDocument = New XmlDocument()
                 configFile.Load(gSettings.ConfigFile)
 
-                Dim selectedNodes As XmlNodeList
-                selectedNodes = configFile.SelectNodes(String.Format("//type[@name='{0}']", txtPolarity.Text))
+                Dim selectedNodes As List(Of XmlNode)
+                ' The name is compared as text, not put into the query, so it may hold any character.
+                selectedNodes = configFile.SelectNodes("//type").Cast(Of XmlNode)().Where(Function(n) n.Attributes("name") IsNot Nothing AndAlso n.Attributes("name").Value = txtPolarity.Text).ToList()
                 If selectedNodes.Count > 0 Then
                     Dim del As MsgBoxResult
                     del = MsgBox("Type already exists! Overwrite?", MsgBoxStyle.YesNo)
@@ -297,7 +299,7 @@ Public Class CustomConfigScalable
                     ElseIf del = MsgBoxResult.Yes Then
                         ' Only the first match is removed, and only in memory; nothing reaches
                         ' disk unless Save below runs.
-                        Dim oldnode As XmlNode = configFile.SelectNodes(String.Format("//type[@name='{0}']", txtPolarity.Text))(0)
+                        Dim oldnode As XmlNode = selectedNodes(0)
                         oldnode.ParentNode.RemoveChild(oldnode)
                     End If
                 End If
@@ -508,8 +510,12 @@ Public Class CustomConfigScalable
 
     Private Sub bgwDiscover_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles bgwDiscover.RunWorkerCompleted
         ' The returned array replaces values whole, so its length becomes the fibre count used by
-        ' the grids and by Save.
-        values = DirectCast(e.Result, String())
+        ' the grids and by Save. A failed discovery leaves values as they were and says why.
+        If e.Error IsNot Nothing Then
+            MsgBox("Discovery failed: " & e.Error.Message)
+        Else
+            values = DirectCast(e.Result, String())
+        End If
         Dim doff As Integer = cmbCurrentView.SelectedIndex
         cmbCurrentView.SelectedIndex = -1
         cmbCurrentView.SelectedIndex = doff

@@ -91,6 +91,9 @@ Public Class PT1
             End If
 
         Catch ex As Exception
+            ' A reply whose version or channel count does not parse leaves no name, so callers
+            ' do not take the device as initialized.
+            _name = String.Empty
             If Me.Port IsNot Nothing AndAlso Me.Port.Open Then
                 Me.Port.Open = False
             End If
@@ -156,7 +159,8 @@ Public Class PT1
     ''' </summary>
     Public Overrides Sub Test(ByVal numFibers As Integer)
         Dim sTest As String = ""
-        ' Starts nonzero so that the loop ends only on a reported 0 or an exception.
+        ' Starts nonzero so that the loop ends only on a reported 0. A failed status query throws
+        ' out of Test, so no unfinished result is read.
         Dim status As Short = 4
         Dim bWaitForCompletion As Boolean = True
         Dim sStatus As String = ""
@@ -188,7 +192,7 @@ Public Class PT1
                     End If
                 End If
             Catch ex As Exception
-                bWaitForCompletion = False
+                Throw
             End Try
         End While
 

@@ -45,7 +45,7 @@ Public Class PT5
             If sList IsNot Nothing AndAlso sList.Contains("PT5") Then
                 ' The identity reply is comma-separated: field 1 is the model and field 3 is the
                 ' firmware version. A reply with fewer than four fields throws, and the Catch
-                ' below closes the port.
+                ' below clears the name and closes the port.
                 _name = sList.Split(Chr(44))(1) & " on " & Me.Port.Address
                 ' Any "Syntax error" text in the version field is stripped so that the number
                 ' parses.
@@ -63,6 +63,7 @@ Public Class PT5
             End If
 
         Catch ex As Exception
+            _name = String.Empty
             If Me.Port IsNot Nothing AndAlso Me.Port.Open Then
                 Me.Port.Open = False
             End If
@@ -113,19 +114,23 @@ Public Class PT5
         Dim sBrightness As String = ""
         ' Below 2.6 the reading goes through a separate SerialPort on the same address and baud.
         ' The first line read is dropped, and the value is whatever arrives during the next 500
-        ' ms. ReadLine throws TimeoutException after 1000 ms of silence.
+        ' ms. ReadLine throws TimeoutException after 1000 ms of silence; the port is closed
+        ' either way.
         If FWVersion < 2.6 Then
                 Dim serComm As New IO.Ports.SerialPort(CType(Me.Port, CommunicationsLib.ComPort).Address, CType(Port, CommunicationsLib.ComPort).Baud) With {
                 .ReadTimeout = 1000
             }
 
             serComm.Open()
-            serComm.Write("B")
-            Thread.Sleep(100)
-            sBrightness = serComm.ReadLine()
-            Thread.Sleep(500)
-            sBrightness = serComm.ReadExisting()
-            serComm.Close()
+            Try
+                serComm.Write("B")
+                Thread.Sleep(100)
+                sBrightness = serComm.ReadLine()
+                Thread.Sleep(500)
+                sBrightness = serComm.ReadExisting()
+            Finally
+                serComm.Close()
+            End Try
         Else
             sBrightness = Query("B")
         End If

@@ -113,14 +113,15 @@ Public Class DeviceJobTests
 
     <Fact>
     Public Sub EthernetUnitIsAddedByAddressAndPortAndAWrongOneFailsToConnect()
-        Using sim As New Sim("--unit", "pt1:12:1.3.8:tcp=127.0.0.1:6224")
+        Using sim As New Sim("--unit", "pt1:12:1.3.8:tcp=127.0.0.1:6224", "--unit", "pt1:12:2:tcp=127.0.0.1:6230")
             Dim main = Window()
             ClickOn(main.lblSettings)
 
             WhileShown(Of ConfigEthernet)(Sub() main.btnAddEth.PerformClick(),
                 Sub(dlg)
-                    ' An address that is no IP address, then one where nothing answers.
-                    For Each target In {"300.000.000.001:6224", "127.000.000.001:6299"}
+                    ' An address that is no IP address, one where nothing answers, and a unit whose
+                    ' firmware version ("2") the program cannot read.
+                    For Each target In {"300.000.000.001:6224", "127.000.000.001:6299", "127.000.000.001:6230"}
                         dlg.mtbIP.Text = target.Split(":"c)(0)
                         dlg.mtbPort.Text = target.Split(":"c)(1)
                         dlg.btnTest.PerformClick()
@@ -204,9 +205,38 @@ Public Class DeviceJobTests
     ' second unit's 1-12.
     <Fact>
     Public Sub DiscoverOverStackedUnitsLightsEachUnitsOwnFibres()
-        Using New Sim("--unit", "pt5:12:2.70:tcp=127.0.0.1:6230:pty=/dev/ttyS_COM26", "--unit", "pt5:12:2.70:tcp=127.0.0.1:6231:pty=/dev/ttyS_COM27", "--cable", "A")
-            Dim main = Window("/dev/ttyS_COM26", "/dev/ttyS_COM27")
+        Using New Sim("--unit", "pt5:12:2.70:tcp=127.0.0.1:6232:pty=/dev/ttyS_COM28", "--unit", "pt5:12:2.70:tcp=127.0.0.1:6233:pty=/dev/ttyS_COM29", "--cable", "A")
+            Dim main = Window("/dev/ttyS_COM28", "/dev/ttyS_COM29")
             Assert.Equal(Enumerable.Range(1, 12).Concat(Enumerable.Range(1, 12)).Select(Function(i) i.ToString()), CType(main.Discover(24), String()))
+        End Using
+    End Sub
+
+    ' A PT5 below firmware 2.6 stops answering during Discover: the reading's own serial port is
+    ' closed again, and the dialog comes back with the wait cursor gone and its controls enabled.
+    <Fact>
+    Public Sub DiscoverFromAUnitThatStopsAnsweringGivesTheDialogBack()
+        Using sim As New Sim("--unit", "pt5:12:2.20:tcp=127.0.0.1:6231:pty=/dev/ttyS_COM26")
+            Dim main = Window("/dev/ttyS_COM26")
+            Globals.unlocked = True
+            main.ChangeEnableStatus(True)
+            ClickOn(main.lblSettings)
+            ' How many files this process holds open on the unit's pty.
+            Dim ports = Function() CInt(Process.Start(New ProcessStartInfo("bash", "-c 'ls -l /proc/$PPID/fd | grep -c ""$(readlink -f /dev/ttyS_COM26)$""'") With {
+                                        .UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd())
+
+            WhileShown(Of CustomConfigScalable)(Sub() main.btnCustomConfig.PerformClick(),
+                Sub(dlg)
+                    dlg.cmbNumberFibers.SelectedItem = "12"
+                    sim.Freeze(True)
+                    Try
+                        WhileShown(Of msgForm)(Sub() dlg.btnDiscover.PerformClick(), Sub(confirm) confirm.btnOK.PerformClick())
+                        WaitUntil(Function() dlg.btnSave.Enabled)
+                    Finally
+                        sim.Freeze(False)
+                    End Try
+                    Assert.True(dlg.btnSave.Enabled AndAlso dlg.Cursor Is Cursors.Default)
+                    Assert.Equal(1, ports())
+                End Sub)
         End Using
     End Sub
 

@@ -48,6 +48,13 @@ Friend Class Sim
         Return lasers.ToArray()
     End Function
 
+    ''' <summary>
+    ''' Stops (True) or resumes (False) the stand-in, as units that stop answering; the pty links stay.
+    ''' </summary>
+    Friend Sub Freeze(stopped As Boolean)
+        Process.Start("kill", If(stopped, "-STOP ", "-CONT ") & proc.Id).WaitForExit()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         ' "quit" lets DeviceSim stop the socat processes of its pty links.
         If Not proc.HasExited Then proc.StandardInput.WriteLine("quit")
