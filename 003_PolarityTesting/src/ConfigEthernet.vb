@@ -19,7 +19,8 @@ Public Class ConfigEthernet
             ' The mask's "." is the culture's decimal separator, which can show as ",".
             ipAddress = ipAddress.Replace(",", ".")
 
-
+            ' A unit connected by an earlier Test is let go first, so its port does not stay open.
+            If ethDevice IsNot Nothing Then ethDevice.Release()
             ethDevice = New PT1(ipAddress, True, portAddress)
             ethDevice.Initialize()
 

@@ -48,7 +48,9 @@ Public Class ConnectionConfig
                 Next
             End If
         Catch ex As Exception
-            'Probably don't care about this exception.
+            ' The operator is told that the serial scan stopped, so a short list is not taken as
+            ' all there is.
+            MsgBox(ex.Message)
         End Try
 
         Try
@@ -84,13 +86,13 @@ Public Class ConnectionConfig
             End If
 
         Catch ex As Exception
-            ' USB errors are shown to the operator, while serial scan errors are ignored.
+            ' USB errors are shown to the operator, as serial scan errors are.
             MsgBox(ex.Message)
         End Try
 
-        ' The list must hold at most six devices here, since there are only six rows. Every box
-        ' gets the numbers 1 to Count, so each can pick any position.
-        For i = 0 To gSettings.DeviceList.Count - 1
+        ' There are only six rows, so only the first six devices are listed. Every box gets the
+        ' numbers 1 to the rows shown, so each can pick any of those positions.
+        For i = 0 To Math.Min(gSettings.DeviceList.Count, 6) - 1
             For Each boxes In connectionNumbers
                 boxes.Items.Add((i + 1).ToString)
             Next

@@ -214,7 +214,7 @@ Public Class clsSettings
             ' entries become 4 and the new configuration goes to index 3.
             ReDim Preserve HeaderConfigList(HeaderConfigList.Length)
             HeaderConfigList(HeaderConfigList.Length - 1) = newConfig
-            SwitchActiveHeaderConfig(HeaderConfigList.Length - 1)
+            SwitchActiveHeaderConfig(newConfig.name)
         End If
     End Sub
     Friend ReadOnly Property HeaderExists(index As Integer)
@@ -872,10 +872,11 @@ Public Class clsSettings
         End Try
     End Sub
     ''' <summary>
-    ''' Returns False when the list is empty or no configuration has the name.
+    ''' Returns False when no configuration has the name, or when only one is left: the last one
+    ''' stays, so there is always an active configuration in the list.
     ''' </summary>
     Public Function deleteHeaderConfig(name As String) As Boolean
-        If HeaderConfigList.Length < 1 Then
+        If HeaderConfigList.Length <= 1 Then
             Return False
         Else
             Dim targetConfig As HeaderConfiguration = Nothing
