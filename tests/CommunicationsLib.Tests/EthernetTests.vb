@@ -33,6 +33,24 @@ Public Class EthernetTests
                           Send(peer, "late" & vbLf)
                       End Sub)
             Assert.Equal("late", eth.Read(False))
+
+            ' With and without a termination character, "1." arrives first and the rest later.
+            eth.ReadTimeout = 1000
+            eth.EOMDelay = 300
+            For Each term As Char In {vbLf, Nothing}
+                eth.TerminationCharacter = term
+                Send(peer, "1.")
+                StartPeer(Sub()
+                              System.Threading.Thread.Sleep(100)
+                              Send(peer, "23,V" & vbCrLf)
+                          End Sub)
+                Assert.Equal("1.23,V", eth.Read(True))
+            Next
+            ' A peer that closes before the termination character ends the read with an error.
+            eth.TerminationCharacter = vbLf
+            Send(peer, "cut")
+            peer.Close()
+            Assert.Equal(GetType(Exception), ReadEnds(eth))
         End Using
         eth.Open = False
         listener.Stop()
@@ -67,35 +85,6 @@ Public Class EthernetTests
             eth.Open = False
             client.Close()
         Next
-    End Sub
-
-    <Fact>
-    Public Sub ReadableReadKeepsAPointSplitAcrossReceives()
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim eth As New Ethernet("127.0.0.1", PortOf(listener))
-        eth.ReadTimeout = 1000
-        eth.EOMDelay = 300
-        eth.Open = True
-        Using peer As TcpClient = listener.AcceptTcpClient()
-            ' With and without a termination character, "1." arrives first and the rest later.
-            For Each term As Char In {vbLf, Nothing}
-                eth.TerminationCharacter = term
-                Send(peer, "1.")
-                StartPeer(Sub()
-                              System.Threading.Thread.Sleep(100)
-                              Send(peer, "23,V" & vbCrLf)
-                          End Sub)
-                Assert.Equal("1.23,V", eth.Read(True))
-            Next
-            ' A peer that closes before the termination character ends the read with an error.
-            eth.TerminationCharacter = vbLf
-            Send(peer, "cut")
-            peer.Close()
-            Assert.Equal(GetType(Exception), ReadEnds(eth))
-        End Using
-        eth.Open = False
-        listener.Stop()
     End Sub
 
     ''' <summary>
