@@ -162,9 +162,9 @@ Partial Public Class frmPolarity
             ' When codeConfig is set, the scan is only copied into the barcode configuration
             ' dialog and the headers are not filled.
             If codeConfig Then
-                Me.Invoke(New EventHandler(Sub() processScanResultsConfig()))
+                processScanResultsConfig()
             Else
-                Me.Invoke(New EventHandler(Sub() processScanResults()))
+                processScanResults()
             End If
         End If
         barcode = String.Empty
