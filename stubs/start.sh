@@ -28,4 +28,4 @@ home="${POLARITY_HOME:-$root/home}"
 mkdir -p "$home"
 cd "$home"
 LD_PRELOAD="$root/stubs/ptyfix/libptyfix.so" \
-  mono "$root/003_PolarityTesting/src/bin/Debug/net48/PolarityTesting.exe"
+  mono "$root/PolarityTesting/bin/Debug/net48/PolarityTesting.exe"
