@@ -40,16 +40,16 @@ Public Class Ethernet
     End Sub
 
 
-    Public Sub New(strAddress As String, newValue As Integer, Optional bListen As Boolean = False)
+    Public Sub New(strAddress As String, iPort As Integer, Optional bListen As Boolean = False)
         If Not System.Net.IPAddress.TryParse(strAddress, TargetIPAdd) Then
             Me.TargetIPAdd = Nothing
             Throw New ArgumentException("Invalid IP address")
         End If
-        If newValue < 0 OrElse newValue > 65535 Then
+        If iPort < 0 OrElse iPort > 65535 Then
             Me.portNum = -1
             Throw New ArgumentException("Invalid port number")
         End If
-        Me.portNum = newValue
+        Me.portNum = iPort
         Me.QueryDelay = Ethdelay
         Me.Listen = bListen
         Me.cTerminationCharacter = Nothing
@@ -170,8 +170,6 @@ Public Class Ethernet
                     ' In client mode this endpoint is the remote target. In listen mode it is the
                     ' local bind address, so Address must belong to a local interface.
                     Dim localEP As IPEndPoint = New IPEndPoint(TargetIPAdd, Me.Port)
-                    Dim resultAsync As IAsyncResult
-                    Dim successMethod1 As Boolean
                     Dim Listener As Socket
                     Try
 
@@ -180,10 +178,9 @@ Public Class Ethernet
                             tcp = New Socket(localEP.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
                             tcp.ReceiveTimeout = Me.ReadTimeout
                             tcp.SendTimeout = 100
-                            resultAsync = tcp.BeginConnect(TargetIPAdd, Me.Port, Nothing, Nothing)
                             ' The wait result is not used. Success is judged by tcp.Connected
                             ' after the wait.
-                            successMethod1 = resultAsync.AsyncWaitHandle.WaitOne(Me.ReadTimeout, True)
+                            tcp.BeginConnect(TargetIPAdd, Me.Port, Nothing, Nothing).AsyncWaitHandle.WaitOne(Me.ReadTimeout, True)
                             System.Threading.Thread.Sleep(1)
 
 
@@ -440,19 +437,19 @@ Public Class Ethernet
                 Task.WaitAll(asyncRequest)
                 FoundHosts = asyncRequest.Result
             End If
-            For Each foundEnum As IZeroconfHost In FoundHosts
+            For Each foundHost As IZeroconfHost In FoundHosts
                 Dim bContinue As Boolean = True
                 ' A host passes only if its text contains every filter. The default empty array
                 ' passes all hosts.
                 If Me.HostFilters IsNot Nothing Then 'If host filters are specified, only return an address for hosts on the filter list
                     For i As Integer = 0 To HostFilters.Length - 1
-                        If Not foundEnum.ToString().Contains(HostFilters(i)) Then
+                        If Not foundHost.ToString().Contains(HostFilters(i)) Then
                             bContinue = False
                         End If
                     Next
                 End If
                 If bContinue Then
-                    For Each hostAddress As String In foundEnum.IPAddresses
+                    For Each hostAddress As String In foundHost.IPAddresses
                         strList.Add(hostAddress)
                     Next
                 End If
@@ -463,8 +460,8 @@ Public Class Ethernet
             Dim asyncRequest As Task(Of ILookup(Of String, String)) = ZeroconfResolver.BrowseDomainsAsync(TimeSpan.FromMilliseconds(AddressScanTime), 2,, Nothing)
             Task.WaitAll(asyncRequest)
             foundServices = asyncRequest.Result
-            For Each foundEnum As IGrouping(Of String, String) In foundServices
-                svcAddresses = foundEnum.ToArray
+            For Each serviceGroup As IGrouping(Of String, String) In foundServices
+                svcAddresses = serviceGroup.ToArray
                 For i As Integer = 0 To svcAddresses.Length - 1
                     strList.Add(svcAddresses(i))
                 Next
@@ -474,7 +471,7 @@ Public Class Ethernet
     End Function
 
     Public Function GetAllConnectionRecords() As System.Collections.Generic.List(Of ConnectionInformationRecord) Implements IInfoQueryableConnection.GetAllConnectionRecords
-        Dim strList As New List(Of ConnectionInformationRecord)
+        Dim records As New List(Of ConnectionInformationRecord)
         Dim connRecord As ConnectionInformationRecord
         Dim PropType As EConnectionPropertyType
         Dim foundServices As ILookup(Of String, String)
@@ -487,25 +484,25 @@ Public Class Ethernet
                 Task.WaitAll(asyncRequest)
                 FoundHosts = asyncRequest.Result
             End If
-            For Each foundEnum As IZeroconfHost In FoundHosts
+            For Each foundHost As IZeroconfHost In FoundHosts
                 Dim bContinue As Boolean = True
                 If Me.HostFilters IsNot Nothing Then 'If host filters are specified, only return an address for hosts on the filter list
                     For i As Integer = 0 To HostFilters.Length - 1
-                        If Not foundEnum.ToString().Contains(HostFilters(i)) Then
+                        If Not foundHost.ToString().Contains(HostFilters(i)) Then
                             bContinue = False
                         End If
                     Next
                 End If
                 If bContinue Then
-                    For Each hostAddress As String In foundEnum.IPAddresses
+                    For Each hostAddress As String In foundHost.IPAddresses
                         connRecord = New ConnectionInformationRecord(hostAddress)
                         ' The port comes from the service entry for ServiceName. Every address of
                         ' a host gets the same port and properties.
-                        connRecord.Properties.Add(New ConnectionProperty(EConnectionPropertyType.Port, CStr(foundEnum.Services(ServiceName).Port)))
+                        connRecord.Properties.Add(New ConnectionProperty(EConnectionPropertyType.Port, CStr(foundHost.Services(ServiceName).Port)))
                         ' Only the first property set is read. Keys and values are paired by
                         ' position.
-                        For propI As Integer = 0 To foundEnum.Services(ServiceName).Properties(0).Count - 1
-                            Select Case foundEnum.Services(ServiceName).Properties(0).Keys(propI)
+                        For propI As Integer = 0 To foundHost.Services(ServiceName).Properties(0).Count - 1
+                            Select Case foundHost.Services(ServiceName).Properties(0).Keys(propI)
                                 Case "SerialNumber"
                                     PropType = EConnectionPropertyType.SerialNumber
                                 Case "Manufacturer"
@@ -519,9 +516,9 @@ Public Class Ethernet
                                 Case Else
                                     PropType = EConnectionPropertyType.Unknown
                             End Select
-                            connRecord.Properties.Add(New ConnectionProperty(PropType, foundEnum.Services(ServiceName).Properties(0).Values(propI)))
+                            connRecord.Properties.Add(New ConnectionProperty(PropType, foundHost.Services(ServiceName).Properties(0).Values(propI)))
                         Next
-                        strList.Add(connRecord)
+                        records.Add(connRecord)
                     Next
                 End If
             Next
@@ -529,14 +526,13 @@ Public Class Ethernet
             Dim asyncRequest As Task(Of ILookup(Of String, String)) = ZeroconfResolver.BrowseDomainsAsync(TimeSpan.FromMilliseconds(AddressScanTime), 2,, Nothing)
             Task.WaitAll(asyncRequest)
             foundServices = asyncRequest.Result
-            For Each foundEnum As IGrouping(Of String, String) In foundServices
-                Dim ServiceStr As String() = foundEnum.ToArray
-                For Each addrStr As String In ServiceStr
+            For Each serviceGroup As IGrouping(Of String, String) In foundServices
+                For Each addrStr As String In serviceGroup
                     ' Browse results carry no port or device properties, only the address.
-                    strList.Add(New ConnectionInformationRecord(addrStr))
+                    records.Add(New ConnectionInformationRecord(addrStr))
                 Next
             Next
         End If
-        Return strList
+        Return records
     End Function
 End Class
