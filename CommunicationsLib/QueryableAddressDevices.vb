@@ -17,7 +17,7 @@
     Private Const sStatusName As String = "NationalInstruments.NI4882.GpibStatus"
     Private Const sAddressName As String = "NationalInstruments.NI4882.Address"
     Private Const sBoardName As String = "NationalInstruments.NI4882.Board"
-    Private Const sAddressCollection As String = "NationaInstruments.NI4882.AddressCollection"
+    Private Const sAddressCollection As String = "NationalInstruments.NI4882.AddressCollection"
     Private Const sTimeoutValue As String = "NationalInstruments.NI4882.TimeoutValue"
 
     Private dll As System.Reflection.Assembly ' Handle for the "National Instruments.NI4882" dll .
@@ -25,12 +25,12 @@
     Private addressType As System.Type ' Handle to the Published Address class.
     Private boardType As System.Type ' Handle to the Published Board class.
     Private collectionType As System.Type ' Handle to the Published collection class.
-    Private toValueType As System.Type ' Contains the TimeoutValue Enumerator .
-    Private toFields As System.Reflection.FieldInfo()
+    Private timeoutValueType As System.Type ' Contains the TimeoutValue Enumerator .
+    Private timeoutFields As System.Reflection.FieldInfo()
     ''' <summary>
     ''' Device addresses must be 1 to 30; 0 is the controller's own address and is rejected.
     ''' </summary>
-    Private Const intMaxdevices As Integer = 30 'largest allowable Address .
+    Private Const intMaxAddress As Integer = 30 'largest allowable Address .
     'Delay added between commands
     Private Const GPIBdelay As Integer = 25
 #End Region '-----------------------------------------------------------------------------------------
@@ -57,8 +57,8 @@
         addressType = dll.GetType(sAddressName)
         boardType = dll.GetType(sBoardName)
         collectionType = dll.GetType(sAddressCollection)
-        toValueType = dll.GetType(sTimeoutValue)
-        toFields = toValueType.GetFields
+        timeoutValueType = dll.GetType(sTimeoutValue)
+        timeoutFields = timeoutValueType.GetFields
         MyStatus = statusType.GetConstructor(System.Type.EmptyTypes).Invoke(Nothing)
         ' Assigning board forces a reinitialization of the shared board, including an interface
         ' clear; the BoardInit(False) below acts only if that failed.
@@ -78,12 +78,12 @@
         addressType = dll.GetType(sAddressName)
         boardType = dll.GetType(sBoardName)
         collectionType = dll.GetType(sAddressCollection)
-        toValueType = dll.GetType(sTimeoutValue)
-        toFields = toValueType.GetFields
+        timeoutValueType = dll.GetType(sTimeoutValue)
+        timeoutFields = timeoutValueType.GetFields
         MyStatus = statusType.GetConstructor(System.Type.EmptyTypes).Invoke(Nothing)
         QueryDelay = GPIBdelay
         BoardInit(False)
-        If intPAD > 0 And intPAD <= intMaxdevices Then
+        If intPAD > 0 And intPAD <= intMaxAddress Then
             ' Verify that the specified PAD is valid .
             Dim tmp_types(0) As Type ' Hold the argument types used by the constructor .
             Dim tmp_args(0) As Object ' Hold the arguments to be passed to the constructor .
@@ -124,16 +124,16 @@
             Return MyAddress.PrimaryAddress.ToString
         End Get
         Set(ByVal value As String)
-            Dim tmpAddress As Integer
+            Dim intPAD As Integer
             Dim tmp_types(0) As Type ' Hold the argument types used by the constructor .
             Dim tmp_args(0) As Object ' Hold the arguments to be passed to the constructor .
             ' CInt throws on non-numeric text; an out-of-range number only sets CommError and
             ' keeps the previous address.
-            tmpAddress = CInt(value)
-            If tmpAddress > 0 And tmpAddress <= intMaxdevices Then
+            intPAD = CInt(value)
+            If intPAD > 0 And intPAD <= intMaxAddress Then
                 ' Verify that the specified PAD is valid .
                 tmp_types(0) = GetType(System.Byte)
-                tmp_args(0) = CByte(tmpAddress)
+                tmp_args(0) = CByte(intPAD)
                 MyAddress = addressType.GetConstructor(tmp_types).Invoke(tmp_args)
                 If Connected Then CtrlBoard.Clear(MyAddress)
             Else
@@ -148,7 +148,7 @@
             Try
                 If BoardInUse Then
                     ' Probes the bus on every call, so this costs a GPIB transaction each time.
-                    Return CBool(CtrlBoard.FindListener(MyAddress) = True)
+                    Return CtrlBoard.FindListener(MyAddress)
                 Else
                     Return False
                 End If
@@ -211,11 +211,11 @@
                 tmp_args(0) = boardIndex
                 ' Errors from building the board are swallowed and leave BoardInUse False, so
                 ' callers see them only through Open or Connected.
-                CtrlBoard = (boardType.GetConstructor(tmp_types).Invoke(tmp_args))
+                CtrlBoard = boardType.GetConstructor(tmp_types).Invoke(tmp_args)
                 ' Resets the bus so every device starts from a known state.
                 CtrlBoard.SendInterfaceClear()
                 Try
-                    Dim tmp_result = CtrlBoard.FindListeners
+                    CtrlBoard.FindListeners()
                     ' Initialize Board complete .
                     BoardInUse = True
                 Catch ex As Exception
@@ -235,7 +235,7 @@
     End Sub
 
     Public Overloads Function Read() As Byte()
-        Return CType(CtrlBoard.ReadByteArray(MyAddress), Byte())
+        Return CtrlBoard.ReadByteArray(MyAddress)
     End Function
 
     ''' <summary>
@@ -243,26 +243,26 @@
     ''' trailing terminator whitespace.
     ''' </summary>
     Public Overrides Function Read(ByVal readableOnly As Boolean) As String
-        Dim responstring As String = System.String.Empty
+        Dim response As String = String.Empty
         If Connected Then
-            responstring = CType(CtrlBoard.ReadString(MyAddress), String)
+            response = CtrlBoard.ReadString(MyAddress)
         End If
-        Return responstring.Trim
+        Return response.Trim
     End Function
 
     Public Overrides Function GetAllAddresses() As String()
-        Dim tmp_collection As Object = Nothing
+        Dim listeners As Object = Nothing
         Try
             BoardInit(False)
-            tmp_collection = CtrlBoard.FindListeners
+            listeners = CtrlBoard.FindListeners
             ' With no listeners the count is 0, so the bound is -1 and an empty array is returned.
-            Dim tmp_addresses(CInt(tmp_collection.Count - 1)) As String
+            Dim addresses(CInt(listeners.Count - 1)) As String
             Dim n As Integer = 0
-            For Each x As Object In tmp_collection
-                tmp_addresses(n) = CStr(x.PrimaryAddress)
+            For Each x As Object In listeners
+                addresses(n) = CStr(x.PrimaryAddress)
                 n += 1
             Next
-            Return tmp_addresses
+            Return addresses
         Catch
             ' Any failure, including an uninitialized board, returns Nothing rather than an empty
             ' array.
@@ -283,8 +283,8 @@
         Get
             Dim i As Integer
             If CtrlBoard Is Nothing Then Call BoardInit(False)
-            For i = 1 To toFields.Length - 1
-                If toFields(i).GetValue(toValueType) = CtrlBoard.IOTimeout Then
+            For i = 1 To timeoutFields.Length - 1
+                If timeoutFields(i).GetValue(timeoutValueType) = CtrlBoard.IOTimeout Then
                     Return CType(i - 1, TimeoutValue)
                 End If
             Next
@@ -294,7 +294,7 @@
         End Get
         Set(ByVal value As TimeoutValue)
             If CtrlBoard Is Nothing Then Call BoardInit(False)
-            CtrlBoard.IOTimeout = toFields(CInt(value) + 1).GetValue(toValueType)
+            CtrlBoard.IOTimeout = timeoutFields(CInt(value) + 1).GetValue(timeoutValueType)
         End Set
     End Property
 #End Region '-----------------------------------------------------------------------------------------
@@ -407,9 +407,8 @@ End Class
 
     Public Overrides Function GetAllAddresses() As String()
         Try
-            Dim Addresses As New List(Of String)
             ' VISA pattern for USB instrument resources; Distinct drops duplicate entries.
-            Addresses = Ivi.Visa.GlobalResourceManager.Find("USB?*INSTR")
+            Dim Addresses As List(Of String) = Ivi.Visa.GlobalResourceManager.Find("USB?*INSTR")
             Return Addresses.Distinct.ToArray
         Catch ex As Exception
             Return Nothing
@@ -420,8 +419,7 @@ End Class
         Dim connectionRecords As New List(Of ConnectionInformationRecord)
         Dim connectionRecord As ConnectionInformationRecord
         Dim addrSplit As String()
-        Dim tmpS As String = String.Empty
-        connectionRecords = New List(Of ConnectionInformationRecord)
+        Dim propertyValue As String = String.Empty
         Try
             For Each resourceAddress As String In Ivi.Visa.GlobalResourceManager.Find("USB?*INSTR").Distinct
                 connectionRecord = New ConnectionInformationRecord(resourceAddress)
@@ -432,16 +430,16 @@ End Class
                 If addrSplit.Length > 3 Then
                     ' Known IDs are replaced by their mapped name; unknown ones are reported as
                     ' the raw ID.
-                    If Not idToNameLookup.TryGetValue(addrSplit(2), tmpS) Then tmpS = addrSplit(2)
-                    connectionRecord.Properties.Add(New ConnectionProperty(EConnectionPropertyType.Manufacturer, tmpS))
+                    If Not idToNameLookup.TryGetValue(addrSplit(2), propertyValue) Then propertyValue = addrSplit(2)
+                    connectionRecord.Properties.Add(New ConnectionProperty(EConnectionPropertyType.Manufacturer, propertyValue))
                 End If
                 If addrSplit.Length > 5 Then
-                    If Not idToNameLookup.TryGetValue(addrSplit(4), tmpS) Then tmpS = addrSplit(4)
-                    connectionRecord.Properties.Add(New ConnectionProperty(EConnectionPropertyType.Model, tmpS))
+                    If Not idToNameLookup.TryGetValue(addrSplit(4), propertyValue) Then propertyValue = addrSplit(4)
+                    connectionRecord.Properties.Add(New ConnectionProperty(EConnectionPropertyType.Model, propertyValue))
                 End If
                 If addrSplit.Length > 7 Then
-                    tmpS = addrSplit(6)
-                    connectionRecord.Properties.Add(New ConnectionProperty(EConnectionPropertyType.SerialNumber, tmpS))
+                    propertyValue = addrSplit(6)
+                    connectionRecord.Properties.Add(New ConnectionProperty(EConnectionPropertyType.SerialNumber, propertyValue))
                 End If
                 connectionRecords.Add(connectionRecord)
             Next
@@ -452,7 +450,7 @@ End Class
     End Function
 
     Public Overrides Function Read(readableOnly As Boolean) As String
-        Dim buffer(4096) As Byte
+        Dim buffer As Byte()
         Dim returnValue As String = String.Empty
         Do
             buffer = visa.RawIO.Read(4096)
