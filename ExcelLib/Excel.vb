@@ -50,7 +50,6 @@ Public Class Excel
     Private iCachedRowIndex As Integer
     Private iHighestRowIndex As Integer
     Private iCacheSheetIndex As Integer
-    Private bDiscardChanges As Boolean
     ''' <summary>
     ''' This function resets/clear data from the cache variables
     ''' </summary>
@@ -93,11 +92,9 @@ Public Class Excel
         ' The name must be unique across the current sheets, otherwise InvalidOperationException
         ' is thrown. SheetId and the default relationship id both come from index: index 2 gives
         ' SheetId 3 and id "Id3".
-        Dim bCheck As Boolean = False
         'First, check for sheet duplicates
         For Each sheet In xlsSheetListNew
             If sheet.Name = name Then
-                bCheck = True
                 Throw New System.InvalidOperationException("Duplicate sheet name")
             End If
         Next
@@ -693,7 +690,6 @@ Public Class Excel
             Else
 
                 'Get index of first filled entry
-                Dim nNumOfEntries As Integer = workerRow.Elements().Count
                 Dim firstFilledCell As Cell = Nothing
                 For Each oCell As Cell In workerRow.Elements(Of Cell)
                     ' Finds the first cell to the right of the target. InsertBefore with Nothing
@@ -1034,7 +1030,6 @@ Public Class Excel
     Public Function OpenExcelFile(ByVal filename As String, Optional bAutoSave As Boolean = True, Optional bSetCalculationProperties As Boolean = False) As Boolean
         Dim OpenSettings As DocumentFormat.OpenXml.Packaging.OpenSettings = New DocumentFormat.OpenXml.Packaging.OpenSettings()
         OpenSettings.AutoSave = bAutoSave
-        Dim worksheetListIndex As Integer
         ClearCache()
 
         Try
@@ -1064,7 +1059,6 @@ Public Class Excel
         End If
         xlsSheets = xlsBook.GetFirstChild(Of Sheets)()
         Dim sid As String
-        Dim ws As Worksheet
         numSheets = xlsSheets.ChildElements.Count
 
         xlsSheetListNew.Clear()
@@ -1073,7 +1067,6 @@ Public Class Excel
         xlsWorksheetPartListNew.Clear()
 
         Dim c As IEnumerable(Of WorksheetPart) = xlsBookPart.WorksheetParts
-        worksheetListIndex = 0
         ' Each Sheet is paired with its WorksheetPart through the relationship id, so the four
         ' lists end up in the workbook's sheet order.
         For i As Integer = 0 To CShort(numSheets - 1)
@@ -1082,7 +1075,6 @@ Public Class Excel
                 sid = xlsBookPart.GetIdOfPart(part)
                 If sid = xlsSheetListNew(i).Id.Value Then
                     xlsWorksheetPartListNew.Insert(i, part)
-                    ws = part.Worksheet
                     xlsWorksheetListNew.Insert(i, part.Worksheet)
                     xlsSheetDataListNew.Insert(i, xlsWorksheetListNew(i).GetFirstChild(Of SheetData)())
                 End If
