@@ -508,7 +508,7 @@ Public Class Excel
         ' makes First() throw.
         Dim rowNum As Integer = 1
         While xlsSheetDataListNew(sheetIndex).Elements(Of Row).Where(Function(r) r.RowIndex.Value = rowNum).Count <> 0
-            Dim rows = DirectCast(xlsSheetDataListNew(sheetIndex).Elements(Of Row).Where(Function(r) r.RowIndex.Value = rowNum), IEnumerable(Of Row))
+            Dim rows = xlsSheetDataListNew(sheetIndex).Elements(Of Row).Where(Function(r) r.RowIndex.Value = rowNum)
             Dim empty As Boolean = False
             For Each row As Row In rows
                 Dim cell As Cell = row.Elements(Of Cell).First()
@@ -1069,7 +1069,7 @@ Public Class Excel
         Dim c As IEnumerable(Of WorksheetPart) = xlsBookPart.WorksheetParts
         ' Each Sheet is paired with its WorksheetPart through the relationship id, so the four
         ' lists end up in the workbook's sheet order.
-        For i As Integer = 0 To CShort(numSheets - 1)
+        For i As Integer = 0 To numSheets - 1
             xlsSheetListNew.Insert(i, DirectCast(xlsSheets.ChildElements.GetItem(i), Sheet))
             For Each part As WorksheetPart In c
                 sid = xlsBookPart.GetIdOfPart(part)
@@ -1262,7 +1262,7 @@ Public Class Excel
                 numberingformats.Append(numberFormat)
             End If
 
-            Dim cellformatstyle As CellFormat = cellformats.ElementAt(CInt(styleIndex))
+            Dim cellformatstyle As CellFormat = cellformats.ElementAt(styleIndex)
             ' The cell's current format is cloned with only its number format changed, so font,
             ' fill and border are kept. An identical CellFormat already present is reused: match
             ' counts the entries before it, which makes it that entry's index.
@@ -1361,7 +1361,7 @@ Public Class Excel
             Dim cell As Cell = worksheetPart.Worksheet.Descendants(Of Cell).Where(Function(c) c.CellReference = celladdress).FirstOrDefault()
             Dim styleIndex As Integer
             If cell.StyleIndex Is Nothing Then
-                styleIndex = CInt(0)
+                styleIndex = 0
             Else
                 styleIndex = CInt(cell.StyleIndex.Value)
             End If
@@ -1483,25 +1483,25 @@ Public Class Excel
         Dim mergeCell As MergeCell
         Dim mergeCells As MergeCells
         ' A worksheet holds at most one MergeCells element, so an existing one is reused.
-        If CType(worksheet.Elements(Of MergeCells), IEnumerable(Of MergeCells)).Count > 0 Then
+        If worksheet.Elements(Of MergeCells).Count > 0 Then
             mergeCells = worksheet.Elements(Of MergeCells).First()
         Else
             mergeCells = New MergeCells()
-            If CType(worksheet.Elements(Of CustomSheetViews), IEnumerable(Of CustomSheetViews)).Count > 0 Then ' CustomSheetViews must go after DataConsolidate and right before MergeCells
+            If worksheet.Elements(Of CustomSheetViews).Count > 0 Then ' CustomSheetViews must go after DataConsolidate and right before MergeCells
                 worksheet.InsertAfter(mergeCells, worksheet.Elements(Of CustomSheetViews).First())
-            ElseIf CType(worksheet.Elements(Of DataConsolidate), IEnumerable(Of DataConsolidate)).Count > 0 Then ' DataConsilidate must go after SortState and before HylinkCollection
+            ElseIf worksheet.Elements(Of DataConsolidate).Count > 0 Then ' DataConsilidate must go after SortState and before HylinkCollection
                 worksheet.InsertAfter(mergeCells, worksheet.Elements(Of DataConsolidate).First())
-            ElseIf CType(worksheet.Elements(Of SortState), IEnumerable(Of SortState)).Count > 0 Then ' SortState must go after AutoFilter and before DataConsolidate
+            ElseIf worksheet.Elements(Of SortState).Count > 0 Then ' SortState must go after AutoFilter and before DataConsolidate
                 worksheet.InsertAfter(mergeCells, worksheet.Elements(Of SortState).First())
-            ElseIf CType(worksheet.Elements(Of AutoFilter), IEnumerable(Of AutoFilter)).Count > 0 Then ' AutoFilter must go after SheetCalculationProperties and before SortState
+            ElseIf worksheet.Elements(Of AutoFilter).Count > 0 Then ' AutoFilter must go after SheetCalculationProperties and before SortState
                 worksheet.InsertAfter(mergeCells, worksheet.Elements(Of AutoFilter).First())
-            ElseIf CType(worksheet.Elements(Of Scenarios), IEnumerable(Of Scenarios)).Count > 0 Then ' Scenarios must go after SheetProtection and before AutoFilter
+            ElseIf worksheet.Elements(Of Scenarios).Count > 0 Then ' Scenarios must go after SheetProtection and before AutoFilter
                 worksheet.InsertAfter(mergeCells, worksheet.Elements(Of Scenarios).First())
-            ElseIf CType(worksheet.Elements(Of ProtectedRanges), IEnumerable(Of ProtectedRanges)).Count > 0 Then ' ProtectedRanges must go after SheetProtection and before Scenarios
+            ElseIf worksheet.Elements(Of ProtectedRanges).Count > 0 Then ' ProtectedRanges must go after SheetProtection and before Scenarios
                 worksheet.InsertAfter(mergeCells, worksheet.Elements(Of ProtectedRanges).First())
-            ElseIf CType(worksheet.Elements(Of SheetProtection), IEnumerable(Of SheetProtection)).Count > 0 Then ' SheetProtection must go after SheetCalculationProperties and before ProtectedRanges
+            ElseIf worksheet.Elements(Of SheetProtection).Count > 0 Then ' SheetProtection must go after SheetCalculationProperties and before ProtectedRanges
                 worksheet.InsertAfter(mergeCells, worksheet.Elements(Of SheetProtection).First())
-            ElseIf CType(worksheet.Elements(Of SheetCalculationProperties), IEnumerable(Of SheetCalculationProperties)).Count > 0 Then ' SheetCalculationProperties must go after SheetData and before SheetProtection
+            ElseIf worksheet.Elements(Of SheetCalculationProperties).Count > 0 Then ' SheetCalculationProperties must go after SheetData and before SheetProtection
                 worksheet.InsertAfter(mergeCells, worksheet.Elements(Of SheetCalculationProperties).First())
             Else
                 worksheet.InsertAfter(mergeCells, worksheet.Elements(Of SheetData).First())
