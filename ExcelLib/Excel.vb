@@ -493,8 +493,7 @@ Public Class Excel
     Public Function FirstEmptyRowFast() As Integer
         ' Returns the number of Row elements plus one. This equals the first empty row only when
         ' rows 1..n all exist with no gaps.
-        Dim lRows = xlsSheetDataListNew(sheetIndex).Elements(Of Row)()
-        Return (lRows.Count + 1)
+        Return xlsSheetDataListNew(sheetIndex).Elements(Of Row)().Count + 1
     End Function
 
     ''' <summary>
@@ -1182,9 +1181,8 @@ Public Class Excel
                 stylesheet.NumberingFormats = standardNumberingFormats()
             Else
                 If stylesheet.NumberingFormats.Descendants.Count < 27 Then
-                    For Each standardformatsstring As NumberingFormat In standardNumberingFormats().Cast(Of NumberingFormat)()
-                        Dim stdformatstring As NumberingFormat = CType(standardformatsstring.Clone, NumberingFormat)
-                        stylesheet.NumberingFormats.Append(stdformatstring)
+                    For Each standardFormat As NumberingFormat In standardNumberingFormats().Cast(Of NumberingFormat)()
+                        stylesheet.NumberingFormats.Append(CType(standardFormat.Clone, NumberingFormat))
                     Next
                 End If
             End If
@@ -1221,9 +1219,8 @@ Public Class Excel
                 stylesheet.NumberingFormats = standardNumberingFormats()
             Else
                 If stylesheet.NumberingFormats.Descendants.Count < 27 Then
-                    For Each standardformatsstring As NumberingFormat In standardNumberingFormats().Cast(Of NumberingFormat)()
-                        Dim stdformatstring As NumberingFormat = CType(standardformatsstring.Clone, NumberingFormat)
-                        stylesheet.NumberingFormats.Append(stdformatstring)
+                    For Each standardFormat As NumberingFormat In standardNumberingFormats().Cast(Of NumberingFormat)()
+                        stylesheet.NumberingFormats.Append(CType(standardFormat.Clone, NumberingFormat))
                     Next
                 End If
             End If
