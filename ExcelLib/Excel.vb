@@ -508,17 +508,17 @@ Public Class Excel
         Dim rowNum As Integer = 1
         While xlsSheetDataListNew(sheetIndex).Elements(Of Row).Where(Function(r) r.RowIndex.Value = rowNum).Count <> 0
             Dim rows = xlsSheetDataListNew(sheetIndex).Elements(Of Row).Where(Function(r) r.RowIndex.Value = rowNum)
-            Dim empty As Boolean = False
+            Dim filled As Boolean = False
             For Each row As Row In rows
                 Dim cell As Cell = row.Elements(Of Cell).First()
                 If cell IsNot Nothing Then
                     If cell.CellValue IsNot Nothing Then
-                        empty = True
+                        filled = True
                         Exit For
                     End If
                 End If
             Next
-            If Not empty Then
+            If Not filled Then
                 Exit While
             End If
             rowNum += 1
@@ -1065,12 +1065,12 @@ Public Class Excel
         xlsWorksheetListNew.Clear()
         xlsWorksheetPartListNew.Clear()
 
-        Dim c As IEnumerable(Of WorksheetPart) = xlsBookPart.WorksheetParts
+        Dim worksheetParts As IEnumerable(Of WorksheetPart) = xlsBookPart.WorksheetParts
         ' Each Sheet is paired with its WorksheetPart through the relationship id, so the four
         ' lists end up in the workbook's sheet order.
         For i As Integer = 0 To numSheets - 1
             xlsSheetListNew.Insert(i, DirectCast(xlsSheets.ChildElements.GetItem(i), Sheet))
-            For Each part As WorksheetPart In c
+            For Each part As WorksheetPart In worksheetParts
                 sid = xlsBookPart.GetIdOfPart(part)
                 If sid = xlsSheetListNew(i).Id.Value Then
                     xlsWorksheetPartListNew.Insert(i, part)
@@ -1326,7 +1326,7 @@ Public Class Excel
 
             cellformats = stylesheet.CellFormats
             Dim fillstyle As Fill
-            Dim hex As ForegroundColor
+            Dim foreColor As ForegroundColor
             worksheetPart = CType(workbookPart.GetPartById(sheet.Id), DocumentFormat.OpenXml.Packaging.WorksheetPart)
             cell = worksheetPart.Worksheet.Descendants(Of Cell).Where(Function(c) c.CellReference = celladdress).FirstOrDefault()
             If cell.StyleIndex Is Nothing Then
@@ -1336,13 +1336,13 @@ Public Class Excel
             End If
             fillID = CType(cellformats.ElementAt(styleIndex), CellFormat).FillId
             fillstyle = stylesheet.Fills.Cast(Of Fill)().ElementAt(CInt(fillID.Value))
-            hex = If(fillstyle.PatternFill.ForegroundColor, New ForegroundColor())
-            If Not hex.Indexed Is Nothing Then
+            foreColor = If(fillstyle.PatternFill.ForegroundColor, New ForegroundColor())
+            If Not foreColor.Indexed Is Nothing Then
                 ' Indexed colours are looked up in the stylesheet's own IndexedColors list, so
                 ' that list must exist for indexed fills.
-                colour = Convert.ToInt32(CType(stylesheet.Colors.IndexedColors.ChildElements.ElementAt(CInt(hex.Indexed.Value)), RgbColor).Rgb.Value, 16)
-            ElseIf Not hex.Rgb Is Nothing Then
-                colour = Convert.ToInt32(hex.Rgb, 16)
+                colour = Convert.ToInt32(CType(stylesheet.Colors.IndexedColors.ChildElements.ElementAt(CInt(foreColor.Indexed.Value)), RgbColor).Rgb.Value, 16)
+            ElseIf Not foreColor.Rgb Is Nothing Then
+                colour = Convert.ToInt32(foreColor.Rgb, 16)
             End If
             Return colour
         End Get
@@ -1381,9 +1381,9 @@ Public Class Excel
             ' Fills without a foreground colour or without an RGB value (a theme colour) still
             ' count towards that position. Indexed colours are converted with convertRGB before
             ' comparing.
-            For Each fillstyle1 As Fill In stylesheet.Fills.Cast(Of Fill)()
-                If Not fillstyle1.PatternFill.ForegroundColor Is Nothing Then
-                    Dim fillcolor As ForegroundColor = convertRGB(fillstyle1.PatternFill.ForegroundColor)
+            For Each existingFill As Fill In stylesheet.Fills.Cast(Of Fill)()
+                If Not existingFill.PatternFill.ForegroundColor Is Nothing Then
+                    Dim fillcolor As ForegroundColor = convertRGB(existingFill.PatternFill.ForegroundColor)
 
                     If fillcolor.Rgb IsNot Nothing AndAlso fillcolor.Rgb.Value = newfillstyle.PatternFill.ForegroundColor.Rgb.Value Then
                         foundmultiplefill = True
@@ -1545,10 +1545,10 @@ Public Class Excel
             Dim cells As IEnumerable(Of Cell) = row.Elements(Of Cell)().Where(Function(c) c.CellReference.Value = cellName) 'Select the cell reference out
             ' If the row does not contain the cell we want to put cell, create it.
             If cells.Count() = 0 Then 'If the cell reference does not exist create one
-                Dim cell1 As New Cell() 'define cell 1
-                cell1.CellReference = New StringValue(cellName)
+                Dim cellNew As New Cell()
+                cellNew.CellReference = New StringValue(cellName)
 
-                row.Append(cell1)
+                row.Append(cellNew)
 
                 worksheet.Save()
             End If
