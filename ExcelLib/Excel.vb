@@ -1274,7 +1274,7 @@ Public Class Excel
                     exists = True
                     Exit For
                 Else
-                    match += +1
+                    match += 1
                 End If
             Next
             If Not exists Then
@@ -1410,7 +1410,7 @@ Public Class Excel
                     exists = True
                     Exit For
                 Else
-                    match += +1
+                    match += 1
                 End If
             Next
             If Not exists Then
