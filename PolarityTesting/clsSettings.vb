@@ -155,9 +155,9 @@ Public Class clsSettings
             ' The field is read out, renamed and stored back through the indexer. This stays
             ' correct even if CustomField is a value type, whose changed copy would otherwise be
             ' lost.
-            Dim tmpField As CustomField = _activeHeaderConfig(index)
-            tmpField.name = value
-            _activeHeaderConfig(index) = tmpField
+            Dim field As CustomField = _activeHeaderConfig(index)
+            field.name = value
+            _activeHeaderConfig(index) = field
         End Set
     End Property
     Friend Property AutoIncrement(index As Integer)
@@ -177,7 +177,7 @@ Public Class clsSettings
     ''' <returns>True if headerConfig changed, false otherwise</returns>
     Friend Function SwitchActiveHeaderConfig(headerName As String) As Boolean
         If Not headerName Is Nothing Then
-            Dim tmpold As HeaderConfiguration = _activeHeaderConfig
+            Dim previous As HeaderConfiguration = _activeHeaderConfig
             For Each config In HeaderConfigList
                 ' Every match is assigned, so with duplicate names the last one wins.
                 If config.name = headerName Then
@@ -186,7 +186,7 @@ Public Class clsSettings
             Next
             ' Is compares references. A name that matches nothing returns False, and so does
             ' switching to the configuration already active.
-            If tmpold Is _activeHeaderConfig Then
+            If previous Is _activeHeaderConfig Then
                 Return False
             Else
                 Return True
@@ -237,7 +237,6 @@ Public Class clsSettings
         ReDim HeaderConfigList(0)
         HeaderConfigList(0) = New HeaderConfiguration({"Part Number", "Serial Number", "Operator"}, 0)
         _activeHeaderConfig = HeaderConfigList(0)
-        _devices = New List(Of Device)
     End Sub
     ''' <summary>
     ''' Function to get a list of all header configurations names
@@ -257,13 +256,13 @@ Public Class clsSettings
     ''' </summary>
     Friend Sub loadSettings(check As Boolean)
 
-        Dim tmpname As String
-        Dim tmpstart As String
-        Dim tmpend As String
+        Dim fieldName As String
+        Dim startIndex As String
+        Dim endIndex As String
         Dim curdevi As Integer
         Dim curfield As Integer
-        Dim tmpconfig As HeaderConfiguration = Nothing
-        Dim activeConfigID As String = ""
+        Dim headerConfig As HeaderConfiguration = Nothing
+        Dim activeHeaderName As String = ""
         ' A missing file is created empty and device probing is turned off. Nothing else is
         ' loaded, so the constructor defaults stay.
         If Not My.Computer.FileSystem.FileExists(settingsLoc) Then
@@ -281,8 +280,7 @@ Public Class clsSettings
             ' The whole file is parsed once before anything is changed, so a malformed file exits
             ' here with every setting and the device list left untouched.
             Try
-                Dim temp As New XDocument
-                temp = XDocument.Load(settingsLoc)
+                XDocument.Load(settingsLoc)
             Catch ex As Xml.XmlException
                 Exit Sub
             End Try
@@ -318,51 +316,51 @@ Public Class clsSettings
                                 Case "cbForce1_Checked"
                                     _enforceHeaders = reader.ReadInnerXml
                                 Case "headerconfigs"
-                                    activeConfigID = reader.GetAttribute("activeheader")
+                                    activeHeaderName = reader.GetAttribute("activeheader")
                                     curdevi = 0
                                 Case "headers"
-                                    tmpconfig = New HeaderConfiguration({}, reader.GetAttribute("barcodelength"))
-                                    tmpconfig.name = reader.GetAttribute("name")
-                                    tmpconfig.configID = reader.GetAttribute("configid")
-                                    tmpconfig.testType = reader.GetAttribute("testtype")
+                                    headerConfig = New HeaderConfiguration({}, reader.GetAttribute("barcodelength"))
+                                    headerConfig.name = reader.GetAttribute("name")
+                                    headerConfig.configID = reader.GetAttribute("configid")
+                                    headerConfig.testType = reader.GetAttribute("testtype")
                                     curdevi = curdevi + 1
                                     curfield = 0
                                 Case "field"
-                                    tmpname = reader.GetAttribute("name")
-                                    tmpstart = reader.GetAttribute("startindex")
-                                    tmpend = reader.GetAttribute("endindex")
+                                    fieldName = reader.GetAttribute("name")
+                                    startIndex = reader.GetAttribute("startindex")
+                                    endIndex = reader.GetAttribute("endindex")
                                     ' The element text becomes the field's autoInc value, in the
                                     ' same argument order the AutoIncrement setter uses.
-                                    tmpconfig(curfield) = New CustomField(tmpname, reader.ReadInnerXml, tmpstart, tmpend)
+                                    headerConfig(curfield) = New CustomField(fieldName, reader.ReadInnerXml, startIndex, endIndex)
                                     curfield = curfield + 1
                                     ' A configuration is saved only once its seventh field has
                                     ' been read. A headers element with fewer fields is never
                                     ' added to the list.
                                     If curfield = 7 Then
-                                        SaveHeaderConfig(tmpconfig)
+                                        SaveHeaderConfig(headerConfig)
                                         ' Each saved configuration becomes active in turn. The
                                         ' final choice comes from the activeheader attribute after
                                         ' the loop.
-                                        SwitchActiveHeaderConfig(tmpconfig.name)
+                                        SwitchActiveHeaderConfig(headerConfig.name)
                                     End If
                                 Case "devices"
                                     curdevi = 0
                                 Case "device"
                                     If check = True Then
-                                        Dim temp = reader.ReadInnerXml
+                                        Dim address = reader.ReadInnerXml
 
                                         ' COM is tested first and case-sensitively, so a value
                                         ' containing both COM and d008 becomes a PT5.
-                                        If temp.Contains("COM") Then
-                                            DeviceList.Add(New PT5(temp, 57600, "None", 8, "One"))
-                                        ElseIf temp.Contains("d008") Or temp.Contains("D008") Then
+                                        If address.Contains("COM") Then
+                                            DeviceList.Add(New PT5(address, 57600, "None", 8, "One"))
+                                        ElseIf address.Contains("d008") Or address.Contains("D008") Then
                                             ' ReadInnerXml returns raw markup, so an ampersand in
                                             ' the address comes back as &amp; and is unescaped
                                             ' before the device is built.
-                                            temp = temp.Replace("&amp;", "&")
-                                            DeviceList.Add(New PT1(temp, False, 5025))
+                                            address = address.Replace("&amp;", "&")
+                                            DeviceList.Add(New PT1(address, False, 5025))
                                         Else
-                                            DeviceList.Add(New PT1(temp, True, 5025))
+                                            DeviceList.Add(New PT1(address, True, 5025))
                                         End If
                                     End If
                                     curdevi = curdevi + 1
@@ -380,7 +378,7 @@ Public Class clsSettings
                     ' SwitchActiveHeaderConfig throw, so the first stored configuration is used
                     ' instead.
                     Try
-                        Me.SwitchActiveHeaderConfig(activeConfigID)
+                        Me.SwitchActiveHeaderConfig(activeHeaderName)
                     Catch ex As Exception
                         Me.SwitchActiveHeaderConfig(listHeaderConfigNames(0))
                     End Try
