@@ -29,13 +29,13 @@ Public Class CustomConfigScalable
             handleChangedNumFibers()
 
         ElseIf cmbNumberFibers.Text <> "" Then
-            Dim temp As String = cmbNumberFibers.Text
-            Dim tempnum As Integer = 0
-            If Integer.TryParse(temp, tempnum) AndAlso tempnum > 0 Then
-                If Not cmbNumberFibers.Items.Contains(temp) Then
-                    cmbNumberFibers.Items.Add(temp)
+            Dim typed As String = cmbNumberFibers.Text
+            Dim count As Integer = 0
+            If Integer.TryParse(typed, count) AndAlso count > 0 Then
+                If Not cmbNumberFibers.Items.Contains(typed) Then
+                    cmbNumberFibers.Items.Add(typed)
                 End If
-                cmbNumberFibers.SelectedItem = temp
+                cmbNumberFibers.SelectedItem = typed
                 handleChangedNumFibers()
             End If
         End If
@@ -250,11 +250,7 @@ Public Class CustomConfigScalable
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         Dim num As Integer
         Dim parsed As Integer
-        Dim len As Integer = values.Length
         Dim outstr As String = ""
-
-        Dim settings As New XmlWriterSettings()
-        settings.Indent = True
 
         ' An empty name passes All and then fails the parse, which leaves pname at 0, so it is
         ' refused here as well.
@@ -267,7 +263,6 @@ Public Class CustomConfigScalable
             End If
         End If
 
-        num = MAX_DISPLAYED_VALUE
         outstr = ""
         'Validate our list first
         num = values.Length - 1
@@ -291,12 +286,12 @@ Public Class CustomConfigScalable
                 ' The name is compared as text, not put into the query, so it may hold any character.
                 selectedNodes = configFile.SelectNodes("//type").Cast(Of XmlNode)().Where(Function(n) n.Attributes("name") IsNot Nothing AndAlso n.Attributes("name").Value = txtPolarity.Text).ToList()
                 If selectedNodes.Count > 0 Then
-                    Dim del As MsgBoxResult
-                    del = MsgBox("Type already exists! Overwrite?", MsgBoxStyle.YesNo)
+                    Dim answer As MsgBoxResult
+                    answer = MsgBox("Type already exists! Overwrite?", MsgBoxStyle.YesNo)
 
-                    If del = MsgBoxResult.No Then
+                    If answer = MsgBoxResult.No Then
                         Return
-                    ElseIf del = MsgBoxResult.Yes Then
+                    ElseIf answer = MsgBoxResult.Yes Then
                         ' Only the first match is removed, and only in memory; nothing reaches
                         ' disk unless Save below runs.
                         Dim oldnode As XmlNode = selectedNodes(0)
@@ -348,7 +343,7 @@ Public Class CustomConfigScalable
         Dim default_form As String = ""
         Dim result As New List(Of String)
         Dim numch As Integer = 1
-        Dim dft As Integer
+        Dim page As Integer
         Dim num As Integer
         Dim index As Integer
 
@@ -385,7 +380,7 @@ Public Class CustomConfigScalable
         ' Splitting on CR alone leaves an LF at the start of every line after the first, so token
         ' 2 (after the number and the dash) is still the output. The trailing CR adds one empty
         ' element, so 8 fibres give 9 elements.
-        result.AddRange(default_form.Split(Chr(13)))
+        result.AddRange(default_form.Split(ControlChars.Cr))
 
         ' Fewer than 3 elements means fewer than two lines were built, as happens with no count
         ' selected or an unknown type.
@@ -405,11 +400,11 @@ Public Class CustomConfigScalable
             values(index) = result(index).Split(" "c)(2)
         Next
 
-        dft = cmbCurrentView.SelectedIndex
+        page = cmbCurrentView.SelectedIndex
         ' Setting the same index raises no SelectedIndexChanged. Passing through -1, which the
         ' handler ignores, forces the grids to reload from values.
         cmbCurrentView.SelectedIndex = -1
-        cmbCurrentView.SelectedIndex = dft
+        cmbCurrentView.SelectedIndex = page
     End Sub
 
     Private Sub btnFillA_Click(sender As Object, e As EventArgs) Handles btnFillA.Click
@@ -426,7 +421,7 @@ Public Class CustomConfigScalable
 
     Private Sub btnClear_Click(sender As Object, e As EventArgs) Handles btnClear.Click
         Dim index As Integer
-        Dim doff As Integer
+        Dim page As Integer
 
         For index = 0 To values.Length - 1 Step 1
             ' Blank entries show as empty cells, and Save refuses them until they are filled
@@ -434,9 +429,9 @@ Public Class CustomConfigScalable
             values(index) = ""
         Next
 
-        doff = cmbCurrentView.SelectedIndex
+        page = cmbCurrentView.SelectedIndex
         cmbCurrentView.SelectedIndex = -1
-        cmbCurrentView.SelectedIndex = doff
+        cmbCurrentView.SelectedIndex = page
 
     End Sub
 
@@ -495,17 +490,17 @@ Public Class CustomConfigScalable
             C.Enabled = False
         Next
 
-        Dim running As New WorkerArgs()
+        Dim args As New WorkerArgs()
         ' Only the length is passed to the worker, which runs off the UI thread.
-        running.Length = values.Length
+        args.Length = values.Length
 
-        bgwDiscover.RunWorkerAsync(running)
+        bgwDiscover.RunWorkerAsync(args)
 
     End Sub
 
     Private Sub bgwDiscover_DoWork(sender As Object, e As DoWorkEventArgs) Handles bgwDiscover.DoWork
-        Dim config As WorkerArgs = DirectCast(e.Argument, WorkerArgs)
-        e.Result = frmPolarity.Discover(config.Length)
+        Dim args As WorkerArgs = DirectCast(e.Argument, WorkerArgs)
+        e.Result = frmPolarity.Discover(args.Length)
     End Sub
 
     Private Sub bgwDiscover_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles bgwDiscover.RunWorkerCompleted
@@ -516,9 +511,9 @@ Public Class CustomConfigScalable
         Else
             values = DirectCast(e.Result, String())
         End If
-        Dim doff As Integer = cmbCurrentView.SelectedIndex
+        Dim page As Integer = cmbCurrentView.SelectedIndex
         cmbCurrentView.SelectedIndex = -1
-        cmbCurrentView.SelectedIndex = doff
+        cmbCurrentView.SelectedIndex = page
         Me.Cursor = Cursors.Default
         For Each C As Control In Me.Controls
             C.Enabled = True
