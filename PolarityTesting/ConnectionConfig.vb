@@ -9,7 +9,6 @@ Public Class ConnectionConfig
     Dim connectionLabels() As Label
     Dim closeLabels() As Label
     Dim loaded = False
-    Dim Eth As PT1
 
     Private Sub ConnectionConfig_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         connectionNumbers = {cmbDevice1, cmbDevice2, cmbDevice3, cmbDevice4, cmbDevice5, cmbDevice6}
@@ -55,17 +54,17 @@ Public Class ConnectionConfig
 
         Try
             Dim usbPort As New USB
-            Dim addresses2 As String()
+            Dim usbAddresses As String()
             Dim pt1Device As PT1
             ' Starts as Nothing, so a USB scan that returns nothing takes the Else branch below.
-            addresses2 = Nothing
+            usbAddresses = Nothing
             If usbPort IsNot Nothing Then
-                addresses2 = usbPort.GetAllAddresses()
+                usbAddresses = usbPort.GetAllAddresses()
             End If
 
-            If addresses2 IsNot Nothing Then
-                For n As Integer = 0 To addresses2.Length - 1
-                    pt1Device = New PT1(addresses2(n), False, 5025)
+            If usbAddresses IsNot Nothing Then
+                For n As Integer = 0 To usbAddresses.Length - 1
+                    pt1Device = New PT1(usbAddresses(n), False, 5025)
                     pt1Device.Initialize()
                     If Not String.IsNullOrEmpty(pt1Device.Name) And Not gSettings.DeviceList.Any(Function(dev) dev.Port.Address = pt1Device.Port.Address) Then
                         gSettings.DeviceList.Add(pt1Device)
@@ -78,7 +77,7 @@ Public Class ConnectionConfig
                 ' No USB addresses were found, so drop any USB-attached PT1 left in the list from
                 ' earlier.
                 For i As Integer = gSettings.DeviceList.Count - 1 To 0 Step -1
-                    If TypeOf (gSettings.DeviceList(i)) Is PT1 AndAlso TypeOf (gSettings.DeviceList(i).Port) Is USB AndAlso addresses2 Is Nothing Then
+                    If TypeOf (gSettings.DeviceList(i)) Is PT1 AndAlso TypeOf (gSettings.DeviceList(i).Port) Is USB AndAlso usbAddresses Is Nothing Then
                         gSettings.DeviceList(i).Release()
                         gSettings.DeviceList.RemoveAt(i)
                     End If
@@ -93,8 +92,8 @@ Public Class ConnectionConfig
         ' There are only six rows, so only the first six devices are listed. Every box gets the
         ' numbers 1 to the rows shown, so each can pick any of those positions.
         For i = 0 To Math.Min(gSettings.DeviceList.Count, 6) - 1
-            For Each boxes In connectionNumbers
-                boxes.Items.Add((i + 1).ToString)
+            For Each box In connectionNumbers
+                box.Items.Add((i + 1).ToString)
             Next
             connectionLabels(i).Text = gSettings.DeviceList(i).Name
             closeLabels(i).Visible = True
@@ -127,8 +126,8 @@ Public Class ConnectionConfig
                         End If
                     End If
                 Next
-                For Each obj As Object In senderObj.Items
-                    boxList.Add(obj.ToString)
+                For Each item As Object In senderObj.Items
+                    boxList.Add(item.ToString)
 
                 Next
                 ' boxList ends up holding the one number no other enabled box uses. For example,
