@@ -10,9 +10,9 @@ Public Class ConfigEthernet
 
     Sub Test()
         Try
-            Dim portAddress As Integer
-            ' An empty or unparsable port leaves portAddress at 0.
-            Integer.TryParse(mtbPort.Text, portAddress)
+            Dim portNumber As Integer
+            ' An empty or unparsable port leaves portNumber at 0.
+            Integer.TryParse(mtbPort.Text, portNumber)
 
             Dim ipAddress As String = Regex.Replace(mtbIP.Text, "0*([0-9]+)", "${1}")
             ipAddress = ipAddress.Replace(" ", "")
@@ -21,7 +21,7 @@ Public Class ConfigEthernet
 
             ' A unit connected by an earlier Test is let go first, so its port does not stay open.
             If ethDevice IsNot Nothing Then ethDevice.Release()
-            ethDevice = New PT1(ipAddress, True, portAddress)
+            ethDevice = New PT1(ipAddress, True, portNumber)
             ethDevice.Initialize()
 
         Catch ex As Exception
@@ -46,7 +46,6 @@ Public Class ConfigEthernet
     End Sub
 
     Private Function setUpEthConnection(address As String, port As Integer) As String
-        Dim result As String
         Dim Ethernet As CommunicationsLib.Ethernet = Nothing
 
         Try
@@ -58,8 +57,7 @@ Public Class ConfigEthernet
             Ethernet.Port = port
             Ethernet.Open = True
 
-            result = Ethernet.Query("*IDN?" & vbLf)
-            Return result
+            Return Ethernet.Query("*IDN?" & vbLf)
         Catch ex As Exception
         Finally
             If Ethernet IsNot Nothing Then
