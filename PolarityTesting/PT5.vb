@@ -33,23 +33,23 @@ Public Class PT5
     ''' Initializes the Device
     ''' </summary>
     Public Overrides Sub Initialize()
-        Dim sList As String = ""
+        Dim identity As String = ""
         Try
             ' The constructor always assigns a ComPort, so this cast holds.
             CType(Me.Port, ComPort).ReadTimeout = 500
             Me.Port.QueryDelay = 25
             Me.Port.Open = True
 
-            sList = Query("IDN?")
+            identity = Query("IDN?")
 
-            If sList IsNot Nothing AndAlso sList.Contains("PT5") Then
+            If identity IsNot Nothing AndAlso identity.Contains("PT5") Then
                 ' The identity reply is comma-separated: field 1 is the model and field 3 is the
                 ' firmware version. A reply with fewer than four fields throws, and the Catch
                 ' below clears the name and closes the port.
-                _name = sList.Split(Chr(44))(1) & " on " & Me.Port.Address
+                _name = identity.Split(Chr(44))(1) & " on " & Me.Port.Address
                 ' Any "Syntax error" text in the version field is stripped so that the number
                 ' parses.
-                Dim version As String = sList.Split(Chr(44))(3).Replace("Syntax error", "").Trim()
+                Dim version As String = identity.Split(Chr(44))(3).Replace("Syntax error", "").Trim()
                 ' A new NumberFormatInfo uses "." as the decimal separator under any culture, so
                 ' "2.6" parses as 2.6 on comma-locale machines.
                 Me.FWVersion = Double.Parse(version, Globalization.NumberStyles.Float, New System.Globalization.NumberFormatInfo())
@@ -117,7 +117,7 @@ Public Class PT5
         ' ms. ReadLine throws TimeoutException after 1000 ms of silence; the port is closed
         ' either way.
         If FWVersion < 2.6 Then
-                Dim serComm As New IO.Ports.SerialPort(CType(Me.Port, CommunicationsLib.ComPort).Address, CType(Port, CommunicationsLib.ComPort).Baud) With {
+                Dim serComm As New IO.Ports.SerialPort(Me.Port.Address, CType(Port, CommunicationsLib.ComPort).Baud) With {
                 .ReadTimeout = 1000
             }
 
