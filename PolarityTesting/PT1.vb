@@ -39,15 +39,15 @@ Public Class PT1
     ''' Initializes the Device
     ''' </summary>
     Public Overrides Sub Initialize()
-        Dim sList As String = ""
+        Dim identity As String = ""
 
         If isEthernet Then
-            CType(Port, Ethernet).QueryDelay = 100
+            Port.QueryDelay = 100
             CType(Port, Ethernet).ReadTimeout = 1000
-            ' Replies end with LF, so every command below is terminated with Chr(10).
-            CType(Port, Ethernet).TerminationCharacter = Chr(10)
+            ' Replies end with LF, so every command below is terminated with vbLf.
+            CType(Port, Ethernet).TerminationCharacter = ControlChars.Lf
         Else
-            CType(Port, USB).TerminationCharacter = Chr(10)
+            CType(Port, USB).TerminationCharacter = ControlChars.Lf
         End If
 
         Try
@@ -56,31 +56,31 @@ Public Class PT1
             End If
 
             System.Threading.Thread.Sleep(10)
-            sList = Me.Port.Query("*IDN?" + Chr(10))
+            identity = Me.Port.Query("*IDN?" + vbLf)
 
             ' The device is accepted when the identity reply contains "PT1" or "PTM".
-            If sList IsNot Nothing AndAlso (sList.Contains("PT1") OrElse sList.Contains("PTM")) Then
-                _name = sList.Split(Chr(44))(1) & " on "
+            If identity IsNot Nothing AndAlso (identity.Contains("PT1") OrElse identity.Contains("PTM")) Then
+                _name = identity.Split(Chr(44))(1) & " on "
                 If isEthernet Then
                     _name &= Me.Port.Address
                 Else
                     _name &= "USB"
                 End If
 
-                Dim version As String = sList.Split(Chr(44))(3)
+                Dim version As String = identity.Split(Chr(44))(3)
                 ' The version field carries two periods and only the last is removed: "1.3.8"
                 ' becomes "1.38", the form that the 1.31 and 1.38 thresholds compare against.
                 version = version.Remove(version.LastIndexOf("."), 1) ' Remove extra period in PT1 version
                 Me.FWVersion = Double.Parse(version, Globalization.NumberStyles.Float, New System.Globalization.NumberFormatInfo())
-                Me.Channels = Me.Port.Query("CHAN?" & Chr(10))
+                Me.Channels = Me.Port.Query("CHAN?" & vbLf)
                 Thread.Sleep(10)
                 ' A first reply of 0 is retried once after 10 ms; a second 0 is kept.
                 If (Me.Channels = 0) Then
-                    Me.Channels = Me.Port.Query("CHAN?" & Chr(10))
+                    Me.Channels = Me.Port.Query("CHAN?" & vbLf)
                 End If
 
                 Thread.Sleep(10)
-                Me.Port.Write("LCL 0" & Chr(10))
+                Me.Port.Write("LCL 0" & vbLf)
                 Thread.Sleep(10)
             Else
                 _name = String.Empty
@@ -106,20 +106,20 @@ Public Class PT1
     ''' </summary>
     Public Overrides Sub Vfl(ByVal fiber As Integer)
         ' Unlike PT5, the fiber number is not padded: 3 sends "VFL3".
-        Me.Port.Write("VFL" & fiber.ToString() & Chr(10))
+        Me.Port.Write("VFL" & fiber.ToString() & vbLf)
     End Sub
     ''' <summary>
     ''' VFL
     ''' </summary>
     Public Overrides Sub Fvfl(ByVal fiber As Integer)
-        Me.Port.Write("FVFL" & fiber.ToString() & Chr(10))
+        Me.Port.Write("FVFL" & fiber.ToString() & vbLf)
     End Sub
 
     ''' <summary>
     ''' Lasers Off
     ''' </summary>
     Public Overrides Sub LasersOff()
-        Me.Port.Write("LAS:OFF" & Chr(10))
+        Me.Port.Write("LAS:OFF" & vbLf)
         Thread.Sleep(25)
     End Sub
 
@@ -130,7 +130,7 @@ Public Class PT1
         Dim retVal As String
         Dim sResult As String = ""
 
-        Me.Port.Write("DETECT" & fiber.ToString() & "?" & Chr(10))
+        Me.Port.Write("DETECT" & fiber.ToString() & "?" & vbLf)
         Thread.Sleep(200)
 
         sResult = Me.Port.Read(False).Trim()
@@ -143,7 +143,7 @@ Public Class PT1
             If Me.FWVersion < 1.31 OrElse Me.FWVersion >= 1.38 Then
                 retVal = sResult
             Else
-                retVal = CInt(Integer.Parse(sResult) - 1).ToString
+                retVal = (Integer.Parse(sResult) - 1).ToString
             End If
         Else
             retVal = ""
@@ -166,10 +166,10 @@ Public Class PT1
         Dim sStatus As String = ""
 
         If isEthernet Then
-            CType(Me.Port, Ethernet).QueryDelay = 100
+            Me.Port.QueryDelay = 100
         End If
 
-        Me.Port.Write("TEST:START" & numFibers.ToString() & Chr(10))
+        Me.Port.Write("TEST:START" & numFibers.ToString() & vbLf)
 
         ' Polls every 200 ms on Ethernet and every 25 ms on USB. There is no overall limit;
         ' non-numeric replies keep the loop polling.
@@ -181,7 +181,7 @@ Public Class PT1
             End If
 
             Try
-                sStatus = Me.Port.Query("STATus:OPERation:CONDition?" & Chr(10))
+                sStatus = Me.Port.Query("STATus:OPERation:CONDition?" & vbLf)
 
                 If IsNumeric(sStatus) Then
                     ' A reply that passes IsNumeric but does not fit a Short, such as "1.5", makes
@@ -196,10 +196,10 @@ Public Class PT1
             End Try
         End While
 
-        sTest = Me.Port.Query("TEST:RESULT?" & Chr(10))
+        sTest = Me.Port.Query("TEST:RESULT?" & vbLf)
 
         ' Quotes are removed before splitting: "a,b" in quotes gives "a", "b".
-        sTest = sTest.Replace(Chr(34), "").Trim()
+        sTest = sTest.Replace(ControlChars.Quote, "").Trim()
         _result = Regex.Split(sTest, ",")
 
     End Sub
@@ -214,15 +214,15 @@ Public Class PT1
 
         Dim bWaitForCompletion As Boolean = True
         If isEthernet Then
-            CType(Me.Port, Ethernet).QueryDelay = 100
+            Me.Port.QueryDelay = 100
         End If
 
-        Me.Port.Query("TEST:START" & numFibers.ToString() & "*OPC?" & Chr(10))
+        Me.Port.Query("TEST:START" & numFibers.ToString() & "*OPC?" & vbLf)
 
         While bWaitForCompletion
             Thread.Sleep(25)
             Try
-                Dim status As Short = CShort(Me.Port.Query("STATus:OPERation:CONDition?" & Chr(10)))
+                Dim status As Short = CShort(Me.Port.Query("STATus:OPERation:CONDition?" & vbLf))
                 If status = 0 Then
                     bWaitForCompletion = False
                 End If
@@ -232,9 +232,9 @@ Public Class PT1
             End Try
         End While
 
-        sTest = Me.Port.Query("TEST:RESULT?" & Chr(10))
+        sTest = Me.Port.Query("TEST:RESULT?" & vbLf)
 
-        sTest = sTest.Replace(Chr(34), "").Trim()
+        sTest = sTest.Replace(ControlChars.Quote, "").Trim()
         _result = Regex.Split(sTest, ",")
 
     End Sub
