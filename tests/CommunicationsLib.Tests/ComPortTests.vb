@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports CommunicationsLib
 
 ''' <summary>
-''' C1. The serial port is a socat pty (/dev/ttyS_COM47) whose other end is a TCP connection to the
+''' The serial port is a socat pty (/dev/ttyS_COM47) whose other end is a TCP connection to the
 ''' test. Mono opens a pty only with libptyfix.so in LD_PRELOAD (see stubs/ptyfix/ptyfix.c).
 ''' </summary>
 Public Class ComPortTests

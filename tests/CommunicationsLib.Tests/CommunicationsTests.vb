@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports CommunicationsLib
 
 ''' <summary>
-''' C6: Query and CommError of the base class, through an Ethernet link.
+''' Query and CommError of the base class, through an Ethernet link.
 ''' </summary>
 Public Class CommunicationsTests
     <Fact>

@@ -20,7 +20,7 @@ Public Class NetnsFactAttribute
     End Sub
 End Class
 
-' C3: Ethernet finds a PT1 advertised by an mDNS responder (Makaretu ServiceDiscovery, reached late-bound
+' Ethernet finds a PT1 advertised by an mDNS responder (Makaretu ServiceDiscovery, reached late-bound
 ' since the Makaretu assemblies come with the Zeroconf stand-in and are not referenced here).
 <Trait("Category", "Discovery")>
 Public Class DiscoveryTests

@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports CommunicationsLib
 
 ''' <summary>
-''' C2 against a TCP peer on 127.0.0.1.
+''' Ethernet in client and listen mode against a TCP peer on 127.0.0.1.
 ''' </summary>
 Public Class EthernetTests
     <Fact>

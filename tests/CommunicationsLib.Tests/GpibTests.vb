@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Diagnostics
 
-' C5: GPIBIO on the NI-488.2 stand-in board, whose listeners are TCP peers named in GPIB_LISTENERS.
+' GPIBIO on the NI-488.2 stand-in board, whose listeners are TCP peers named in GPIB_LISTENERS.
 Public Class GpibTests
     Implements IDisposable
 

@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports CommunicationsLib
 
 ''' <summary>
-''' C4 through the Ivi.Visa stand-in, which reaches the instrument named in VISA_RESOURCES over TCP.
+''' USB through the Ivi.Visa stand-in, which reaches the instrument named in VISA_RESOURCES over TCP.
 ''' </summary>
 Public Class UsbTests
     Const Name As String = "USB0::0x1234::0xD008::SN001::INSTR"

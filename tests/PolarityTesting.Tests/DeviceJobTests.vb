@@ -1,6 +1,7 @@
 ''' <summary>
-''' Jobs P2, P3, P6, P7 and P13 run through the main window and its dialogs against units played by
-''' DeviceSim. The dialogs are modal, so each one is worked from a timer once it shows.
+''' Connection setup, the Ethernet dialog, the VFL panel, custom cable types and closing the window,
+''' run through the main window and its dialogs against units played by DeviceSim. The dialogs are
+''' modal, so each one is worked from a timer once it shows.
 ''' </summary>
 Public Class DeviceJobTests
     Implements IDisposable

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job P5: each test run through the main window is written to the results workbook
+''' Each test run through the main window is written to the results workbook
 ''' (settings.xml xFileName, here results.xlsx in the test's home), read back with ExcelLib.
 ''' </summary>
 Public Class ExportTests
@@ -94,7 +94,7 @@ Public Class ExportTests
         End Using
     End Sub
 
-    ' Job P11: a scanner types an upper-case code (Shift down before each capital); after 75 ms of
+    ' A scanner types an upper-case code (Shift down before each capital); after 75 ms of
     ' quiet the configuration named by the code fills the labels and boxes, and one test runs.
     ' Picking the other configuration in the settings panel shows its own auto-increment ticks.
     <Fact>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job P1 and the rules that the start rests on: config.xml into the cable list, the ports that
+''' The start and the rules that it rests on: config.xml into the cable list, the ports that
 ''' count as connected, and the header names on the header labels.
 ''' </summary>
 Public Class MainWindowTests
@@ -21,7 +21,7 @@ Public Class MainWindowTests
         Assert.Equal(Folder & "config.xml", settings.Root.Element("ConfigFile").Value)
     End Sub
 
-    ' Job P13: the borderless window's bottom-right 16 pixels answer the hit test as its resize
+    ' The borderless window's bottom-right 16 pixels answer the hit test as its resize
     ' corner, and a point above them does not.
     <Fact>
     Public Sub BottomRightCornerIsTheResizeCorner()

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job P4, a polarity test through the main window against DeviceSim: one unit, and two units
+''' A polarity test through the main window against DeviceSim: one unit, and two units
 ''' stacked for 24 fibres; then the rules it rests on (result layout per unit kind and firmware,
 ''' a custom type with a dark fibre, a miswired cable as type X).
 ''' </summary>
