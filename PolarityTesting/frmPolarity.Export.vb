@@ -458,7 +458,7 @@ incrementor:
         G.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
     End Sub
 
-    Private Sub MainForm_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
+    Private Sub frmPolarity_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         ' While minimized the client area can be empty, and LinearGradientBrush rejects an empty
         ' rectangle, so painting waits until Resize clears reSizing.
         If Not reSizing Then
@@ -470,7 +470,7 @@ incrementor:
         ResizeRedraw = True
     End Sub
 
-    Private Sub lblClose_Click_1(sender As Object, e As EventArgs) Handles lblClose.Click
+    Private Sub lblClose_Click(sender As Object, e As EventArgs) Handles lblClose.Click
         If CheckNonEmptyPort(0) Then
             ' Errors turning the laser off are ignored so settings are still saved and the form
             ' still closes.

@@ -74,14 +74,14 @@ Partial Public Class frmPolarity
         mousey = Cursor.Position.Y - Me.Top
     End Sub
 
-    Private Sub frm_Polarity_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Private Sub frmPolarity_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         If drag = True Then
             Me.Top = Cursor.Position.Y - mousey
             Me.Left = Cursor.Position.X - mousex
         End If
     End Sub
 
-    Private Sub Form1_MouseUp(ByVal sender As [Object], ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
+    Private Sub frmPolarity_MouseUp(ByVal sender As [Object], ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
 
         drag = False
 

@@ -689,7 +689,7 @@ Partial Public Class frmPolarity
         End If
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnUpdatePwd.Click
+    Private Sub btnUpdatePwd_Click(sender As Object, e As EventArgs) Handles btnUpdatePwd.Click
         UpdatePassword.Show()
 
     End Sub
@@ -698,7 +698,7 @@ Partial Public Class frmPolarity
         Globals.gSettings.OverwriteHeaders = cbOverwrite.Checked
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged_1(sender As Object, e As EventArgs) Handles cbBeep.CheckedChanged
+    Private Sub cbBeep_CheckedChanged(sender As Object, e As EventArgs) Handles cbBeep.CheckedChanged
         Globals.gSettings.BeepOnFail = cbBeep.Checked
     End Sub
 
@@ -720,7 +720,7 @@ Partial Public Class frmPolarity
         BarcodeConfig.Show()
     End Sub
 
-    Private Sub cbHeaderConfig_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbHeaderConfig.SelectedIndexChanged
+    Private Sub cmbHeaderConfig_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbHeaderConfig.SelectedIndexChanged
         'when dd boxes are opened, connect textboxes
 
         Dim cfgname = CStr(cmbHeaderConfig.SelectedItem)

@@ -72,7 +72,7 @@ Partial Public Class frmPolarity
     End Sub
 
 #Region "Form Functions"
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmPolarity_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The working area leaves out the taskbar, so the form fills the screen without covering
         ' it.
         Me.Size = Screen.PrimaryScreen.WorkingArea.Size

@@ -22,7 +22,7 @@ Friend Module Home
     End Sub
 
     ''' <summary>
-    ''' The main window as the program starts it: its default instance, shown, so Form1_Load runs.
+    ''' The main window as the program starts it: its default instance, shown, so frmPolarity_Load runs.
     ''' </summary>
     Friend Function OpenMain() As frmPolarity
         Dim main As frmPolarity = PolarityTesting.My.MyProject.Forms.frmPolarity
