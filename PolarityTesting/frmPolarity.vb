@@ -126,8 +126,7 @@ Partial Public Class frmPolarity
             Else
                 ' File.Create returns an open stream. Disposing it releases the file before
                 ' initializeCustomConfig and readFile use it.
-                Dim tempFS As FileStream = File.Create(customLocation)
-                tempFS.Dispose()
+                File.Create(customLocation).Dispose()
                 Globals.gSettings.initializeCustomConfig(customLocation)
                 readFile(customLocation)
                 gSettings.ConfigFile = customLocation
