@@ -35,18 +35,18 @@ Partial Public Class frmPolarity
         ' After the name sort, position x lines up with header x in gSettings.
         While x < 7
             If gSettings.HeaderExists(x) Then
-                CType(tboxes(x), TextBox).Visible = True
-                CType(tboxes(x), TextBox).Enabled = True
-                CType(labels(x), Label).Visible = True
-                CType(labels(x), Label).Enabled = True
+                tboxes(x).Visible = True
+                tboxes(x).Enabled = True
+                labels(x).Visible = True
+                labels(x).Enabled = True
 
-                CType(labels(x), Label).Text = gSettings.headerItems(x)
+                labels(x).Text = gSettings.headerItems(x)
 
                 x += 1
             Else
-                CType(tboxes(x), TextBox).Visible = False
-                CType(tboxes(x), TextBox).Enabled = False
-                CType(labels(x), Label).Visible = False
+                tboxes(x).Visible = False
+                tboxes(x).Enabled = False
+                labels(x).Visible = False
                 x += 1
             End If
         End While
@@ -107,14 +107,14 @@ Partial Public Class frmPolarity
 
 
     Private Sub runTest()
-        Dim devices As Integer '# of devices
+        Dim channels As Integer
         Dim index As Integer = 0
         Dim tboxes(6) As TextBox
 
         lblStatus.Text = ""
         lblStatus.Refresh()
 
-        Globals.typePol = CType(1, SystemTypes)
+        Globals.typePol = SystemTypes.PT1
         If gSettings.EnforceHeader Then
             For Each tb As Control In gbHeaders.Controls
                 If tb.Name.Contains("Cust") Then
@@ -133,8 +133,8 @@ Partial Public Class frmPolarity
             For i = 0 To 6
                 If gSettings.HeaderExists(i) Then
 
-                    If String.IsNullOrEmpty(CType(tboxes(i), TextBox).Text) Then
-                        CType(tboxes(i), TextBox).Focus()
+                    If String.IsNullOrEmpty(tboxes(i).Text) Then
+                        tboxes(i).Focus()
                         Dim msgf As New msgForm
                         msgf.Text = "Please ensure all header fields have a value!"
                         msgf.ShowDialog()
@@ -161,23 +161,23 @@ Partial Public Class frmPolarity
                 ' selected test must appear before any Nothing entry.
                 Do While Not Globals.tests.ElementAt(x) Is Nothing
                     If Globals.tests.ElementAt(x).Name = cmbCable.SelectedItem Then
-                        devices = Globals.tests.ElementAt(x).Pairs.Count
+                        channels = Globals.tests.ElementAt(x).Pairs.Count
                         Exit Do
                     End If
                     x += 1
                 Loop
             Else
-                devices = Globals.gSettings.DeviceList(0).Channels
+                channels = Globals.gSettings.DeviceList(0).Channels
             End If
 
             'Create the custom connection array
-            ReDim customConnectionList(devices - 1)
+            ReDim customConnectionList(channels - 1)
 
             If cmbCable.SelectedIndex > 2 Then
 
-                For Each x In Globals.tests
-                    If x.Name = cmbCable.SelectedItem Then
-                        For Each p As Pair In x.Pairs
+                For Each test In Globals.tests
+                    If test.Name = cmbCable.SelectedItem Then
+                        For Each p As Pair In test.Pairs
                             ' XFrom is 1-based, so a pair with XFrom 3 and XTo 5 stores "5" at
                             ' position 2. The array has one slot per pair, so XFrom must lie
                             ' between 1 and the pair count.
@@ -187,7 +187,7 @@ Partial Public Class frmPolarity
                 Next
             End If
 
-            doTest(devices, customConnectionList)
+            doTest(channels, customConnectionList)
 
             If Me.lblStatus.Text = "FAIL" Then
                 If Globals.gSettings.BeepOnFail Then
@@ -276,7 +276,7 @@ Partial Public Class frmPolarity
         End If
 
         If Globals.tested Then
-            exportTestData(cmbCable.Text, devices)
+            exportTestData(cmbCable.Text, channels)
         End If
 
     End Sub
