@@ -9,25 +9,22 @@ Partial Public Class frmPolarity
     ''' Tests the connected device. Uses threading for PT-5/PT-1 (when using more than one device) to connect the each device
     ''' in parallel in order to speed up the test.
     ''' </summary>
-    ''' <param name="conType">channel to be tested</param>
+    ''' <param name="channels">number of channels to be tested</param>
     ''' <param name="expcConn">expected connection for current cable type</param>
     ''' <remarks></remarks>
-    Private Sub doTest(ByVal conType As Integer, ByVal expcConn() As String)
+    Private Sub doTest(ByVal channels As Integer, ByVal expcConn() As String)
 
-        Dim output As String = String.Empty
-        Dim input As String = String.Empty
+        Dim laserCommand As String = String.Empty
+        Dim detectorCommand As String = String.Empty
         Dim res As String = ""
-        Dim startTime As Date
 
         ' One slot per connected unit, filled by the reading threads below.
         Dim results(Gsettings.DeviceList.Count - 1) As String
-        Dim resultss() As String
+        Dim readings() As String
         Dim ts(Gsettings.DeviceList.Count - 1) As Thread
 
         Me.mpo = False
         stackedResult = Nothing
-
-        startTime = DateTime.Now()
 
         FindMaxLasSnglUnit()
 
@@ -37,16 +34,16 @@ Partial Public Class frmPolarity
         Next
 
         'if the configuration has more channels than the device has
-        If conType > maxLasSnglUnit Then
+        If channels > maxLasSnglUnit Then
             ' TotalChannels covers all stacked units, so the test only goes on if together they
             ' have enough channels.
-            If Gsettings.TotalChannels >= conType Then
+            If Gsettings.TotalChannels >= channels Then
 
                 'loop through every channel to connect and test each one individually
-                For i As Integer = 1 To conType
+                For i As Integer = 1 To channels
 
                     Dim deviceObj As Device = DetermineDeviceForLaser(i)
-                    DetermineLaserCommands(i, output, input)
+                    DetermineLaserCommands(i, laserCommand, detectorCommand)
                     deviceObj.LasersOff()
 
                     res = res + "Laser " & i.ToString & " Input "
@@ -133,7 +130,7 @@ Partial Public Class frmPolarity
                 ' exception is a 12-fiber cable on a 24-channel unit, which runs 12.
                 If Gsettings.DeviceList(0).FWVersion < 2 And TypeOf Gsettings.DeviceList(0) Is PT5 Then
 
-                    If conType = 12 AndAlso Gsettings.DeviceList(0).Channels = 24 Then
+                    If channels = 12 AndAlso Gsettings.DeviceList(0).Channels = 24 Then
                         Gsettings.DeviceList(0).Test(12)
                     Else
                         Gsettings.DeviceList(0).Test(Gsettings.DeviceList(0).Channels)
@@ -141,7 +138,7 @@ Partial Public Class frmPolarity
 
                 Else
 
-                    Gsettings.DeviceList(0).Test(conType)
+                    Gsettings.DeviceList(0).Test(channels)
 
                 End If
 
@@ -156,23 +153,19 @@ Partial Public Class frmPolarity
 
         End If
 
-        Dim stopTime As Date = DateTime.Now()
-
-        Dim total_milliseconds As Integer = CInt((stopTime - startTime).TotalMilliseconds)
-
         Try
 
-            resultss = If(stackedResult, Gsettings.DeviceList(0).Result)
+            readings = If(stackedResult, Gsettings.DeviceList(0).Result)
 
             ' And binds tighter than Or, so this reads as (firmware above 2.11 And PT5) Or PT1.
             ' Every PT1 uses this compact layout whatever its firmware, and findConnections makes
             ' the same test.
             If stackedResult Is Nothing AndAlso (Gsettings.DeviceList(0).FWVersion > 2.11 And TypeOf Gsettings.DeviceList(0) Is PT5 Or TypeOf Gsettings.DeviceList(0) Is PT1) Then
 
-                ' In this layout entry 0 is not a channel, and entries 1 to conType hold the input
-                ' seen for each output. So conType channels need conType + 1 entries; 12 channels
+                ' In this layout entry 0 is not a channel, and entries 1 to channels hold the input
+                ' seen for each output. So n channels need n + 1 entries; 12 channels
                 ' need 13.
-                If resultss.Length - 1 < conType Then
+                If readings.Length - 1 < channels Then
                     MsgBox("Received less data than expected. Please check that your device is connected properly.")
                     txtResult.Text = ""
                     Exit Sub
@@ -183,7 +176,7 @@ Partial Public Class frmPolarity
 
                     .BringToFront()
 
-                    .RowCount = conType
+                    .RowCount = channels
                     .ColumnCount = 2
 
                     .Columns(0).HeaderText = "Output"
@@ -199,9 +192,9 @@ Partial Public Class frmPolarity
                     .Columns(2).SortMode = DataGridViewColumnSortMode.NotSortable
                     .Columns(2).HeaderText = "Status"
 
-                    For index As Integer = 0 To conType - 1
+                    For index As Integer = 0 To channels - 1
                         .Item(0, index).Value = index + 1
-                        .Item(1, index).Value = resultss(index + 1).Trim()
+                        .Item(1, index).Value = readings(index + 1).Trim()
                     Next
 
                     .ClearSelection()
@@ -211,9 +204,9 @@ Partial Public Class frmPolarity
             Else
 
                 ' The older layout holds four fields per channel, with the output at 4*i+1 and the
-                ' input at 4*i+3. The last channel needs index 4*conType-1, so 12 channels need at
+                ' input at 4*i+3. The last channel needs index 4*channels-1, so 12 channels need at
                 ' least 48 entries, and 48 / 4 = 12.
-                If resultss.Length / 4 < conType Then
+                If readings.Length / 4 < channels Then
 
                     MsgBox("Received less data than expected. Please check that your device is connected properly.")
                     txtResult.Text = ""
@@ -226,7 +219,7 @@ Partial Public Class frmPolarity
 
                     .BringToFront()
 
-                    .RowCount = conType
+                    .RowCount = channels
                     .ColumnCount = 2
 
                     .Columns(0).HeaderText = "Output"
@@ -240,9 +233,9 @@ Partial Public Class frmPolarity
                     .Columns(2).SortMode = DataGridViewColumnSortMode.NotSortable
                     .Columns(2).HeaderText = "Status"
 
-                    For index As Integer = 0 To conType - 1
-                        .Item(0, index).Value = resultss(4 * index + 1)
-                        .Item(1, index).Value = resultss(4 * index + 3)
+                    For index As Integer = 0 To channels - 1
+                        .Item(0, index).Value = readings(4 * index + 1)
+                        .Item(1, index).Value = readings(4 * index + 3)
                     Next
 
                     .ClearSelection()
@@ -266,7 +259,7 @@ Partial Public Class frmPolarity
         Try
 
             ' tested is reset on failure so a half-read result is not treated as a completed test.
-            typePol = findConnections(conType)
+            typePol = findConnections(channels)
 
         Catch ex As IndexOutOfRangeException
 
@@ -294,9 +287,6 @@ Partial Public Class frmPolarity
             status = "FAIL"
 
         End If
-
-        Dim txt As String = "'" & tbCust3.Text & "'"
-        Dim test As String = "'" & typePol & "'"
 
 
     End Sub
@@ -419,15 +409,14 @@ Partial Public Class frmPolarity
     Private Function findConnections(ByVal prmChannels As Integer) As String
 
         Dim result As String = "not found"
-        Dim cableTest(prmChannels - 1) As Integer
         Dim equalLengths As Boolean
         Dim found As Boolean = False
 
         Dim output(prmChannels - 1) As Integer
         Dim input(prmChannels - 1) As Integer
-        Dim resultss() As String = {}
+        Dim readings() As String
 
-        resultss = If(stackedResult, Gsettings.DeviceList(0).Result)
+        readings = If(stackedResult, Gsettings.DeviceList(0).Result)
 
         If stackedResult Is Nothing AndAlso (Gsettings.DeviceList(0).FWVersion > 2.11 And TypeOf Gsettings.DeviceList(0) Is PT5 Or TypeOf Gsettings.DeviceList(0) Is PT1) Then
 
@@ -436,16 +425,16 @@ Partial Public Class frmPolarity
             Try
                 For index As Integer = 0 To prmChannels - 1
 
-                    Dim temp As String = resultss(index + 1).Trim()
+                    Dim reading As String = readings(index + 1).Trim()
                     ' Once one reading is not numeric, equalLengths stays False, and for types
                     ' A, B and C the cable is reported as type X.
-                    equalLengths = If(IsNumeric(temp), equalLengths, False)
+                    equalLengths = If(IsNumeric(reading), equalLengths, False)
 
                     output(index) = (index + 1)
 
                     ' A non-numeric reading is stored as input 0. This is the same value a custom
                     ' pair uses for "no light expected".
-                    input(index) = If(IsNumeric(temp), CInt(temp), 0)
+                    input(index) = If(IsNumeric(reading), CInt(reading), 0)
 
                 Next
 
@@ -461,18 +450,18 @@ Partial Public Class frmPolarity
 
             Try
 
-                For iter As Integer = 0 To resultss.Length - 1
+                For iter As Integer = 0 To readings.Length - 1
                     ' Each record starts at an entry containing "ser". The next entry is the
                     ' 1-based output channel, which picks the array slot (channel 1 goes to index
                     ' 0), and the entry three on is the input. A channel above prmChannels or a
                     ' record cut short throws and ends up as the IndexOutOfRangeException below.
-                    If resultss(iter).Contains("ser") Then
+                    If readings(iter).Contains("ser") Then
 
-                        equalLengths = If(IsNumeric(resultss(iter + 3)), equalLengths, False)
+                        equalLengths = If(IsNumeric(readings(iter + 3)), equalLengths, False)
 
-                        output(CType(resultss(iter + 1), Double) - 1) = resultss(iter + 1)
+                        output(CType(readings(iter + 1), Double) - 1) = readings(iter + 1)
 
-                        input(CType(resultss(iter + 1), Double) - 1) = If(IsNumeric(resultss(iter + 3)), CInt(resultss(iter + 3)), 0)
+                        input(CType(readings(iter + 1), Double) - 1) = If(IsNumeric(readings(iter + 3)), CInt(readings(iter + 3)), 0)
 
                     End If
                 Next
@@ -493,12 +482,12 @@ Partial Public Class frmPolarity
             Dim idx As Integer = 0
             For Each type As TestType In tests
 
-                Dim flag As Boolean = True
+                Dim matches As Boolean = True
 
                 If type.Name = cmbCable.Text Then
 
                     'loops through the pairs and check the length and input does not conflict
-                    'if the length and input conflict a false value is assigned to variable flag and the pair does
+                    'if the length and input conflict a false value is assigned to variable matches and the pair does
                     'not get compared
 
                     idx = 0
@@ -507,17 +496,17 @@ Partial Public Class frmPolarity
                     ' be 0.
                     For Each pairElem As Pair In type.Pairs
                         If pairElem.XTo <> input(idx) And pairElem.XTo <> 0 Then
-                            flag = False
+                            matches = False
                             result = "Cable Type X"
                         ElseIf pairElem.XTo = 0 And input(idx) <> 0 Then
-                            flag = False
+                            matches = False
                             result = "Cable Type X"
                         End If
 
                         idx += 1
                     Next
 
-                    If flag = True Then
+                    If matches = True Then
                         'the pair being compared met both length and input condition
                         result = "Cable Type " & type.Name
                         Exit For
@@ -609,15 +598,15 @@ Partial Public Class frmPolarity
     End Function
 
     Private Sub Order(ByRef toOrder As Array)
-        Dim three(3) As Object
-        Dim four(2) As Object
+        Dim firstFour(3) As Object
+        Dim nextThree(2) As Object
 
         ' Moves the first four elements behind the next three: a b c d e f g becomes e f g a b c
         ' d. toOrder needs at least seven elements.
-        Array.Copy(toOrder, three, 4)
-        Array.Copy(toOrder, 4, four, 0, 3)
-        Array.Copy(four, toOrder, 3)
-        Array.Copy(three, 0, toOrder, 3, 4)
+        Array.Copy(toOrder, firstFour, 4)
+        Array.Copy(toOrder, 4, nextThree, 0, 3)
+        Array.Copy(nextThree, toOrder, 3)
+        Array.Copy(firstFour, 0, toOrder, 3, 4)
     End Sub
 
     Public Function RemoveCharAll(ByVal inputStr As String, ByVal rmvChar As Char) As String
