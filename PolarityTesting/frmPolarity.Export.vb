@@ -15,10 +15,9 @@ Partial Public Class frmPolarity
         Dim emptySpot As Integer
         Dim counter = 0 'counter
         Dim str As String ' a string used for a number of reasons, mostly partial excel cell text
-        Dim str2 As String ' a string used for a number of small reasons, usually to handle specific errors
         Dim no As String ' a string used for partial macro text generation
         Dim n As Char ' a character used as temporary variable
-        Dim rs As String = "RANDOMSTRINGOFCHARACTERS"
+        Dim sentinel As String = "RANDOMSTRINGOFCHARACTERS"
         Dim tB As TextBox ' a boxtext used to set and grab data from the header
         ' Both arrays hold exactly seven entries (indices 0 to 6), so the header group box must
         ' contain exactly seven labels and seven text boxes. More overflows the array, and fewer
@@ -28,7 +27,7 @@ Partial Public Class frmPolarity
         ' Defaults to yes so that, when data was recorded, the export goes ahead without a prompt.
         Dim clickedYES As String = vbYes
         Dim contRes As Boolean = False
-        Dim filename As String
+        Dim detailName As String
         Dim keepGoing As Boolean = False
         If Not tested Then
             clickedYES = MsgBox("No data recorded. Continue anyway?", MsgBoxStyle.YesNo)
@@ -53,9 +52,9 @@ Partial Public Class frmPolarity
             End Try
 
             Dim h = 0
-            For Each obj In gbHeaders.Controls
-                If TypeOf obj Is Label Then
-                    labs(h) = TryCast(obj, Label)
+            For Each ctl In gbHeaders.Controls
+                If TypeOf ctl Is Label Then
+                    labs(h) = TryCast(ctl, Label)
                     h += 1
                 End If
             Next
@@ -64,23 +63,23 @@ Partial Public Class frmPolarity
 
             If gSettings.eDetail Then
                 If gSettings.eOrganizeByConfig Then
-                    filename = name
+                    detailName = name
                 Else
-                    filename = currLength.ToString
+                    detailName = currLength.ToString
                 End If
 incrementer:
                 ' Advances xFileNum while the next numbered file exists, so writing resumes in the
-                ' newest of a consecutive run. With xFileName "log.xlsx" and filename "MPO",
+                ' newest of a consecutive run. With xFileName "log.xlsx" and detailName "MPO",
                 ' number 0 is "log-MPO.xlsx" and number 2 is "log-MPO-2.xlsx".
-                If My.Computer.FileSystem.FileExists(Replace(gSettings.xFileName, ".xlsx", "-" & filename & "-" & (gSettings.xFileNum + 1).ToString & ".xlsx", Compare:=CompareMethod.Text)) Then
+                If My.Computer.FileSystem.FileExists(Replace(gSettings.xFileName, ".xlsx", "-" & detailName & "-" & (gSettings.xFileNum + 1).ToString & ".xlsx", Compare:=CompareMethod.Text)) Then
                     gSettings.xFileNum += 1
                     GoTo incrementer
                 End If
                 Do Until keepGoing
                     If gSettings.xFileNum > 0 Then
-                        str = Replace(gSettings.xFileName, ".xlsx", "-" & filename & "-" & gSettings.xFileNum.ToString & ".xlsx", Compare:=CompareMethod.Text)
+                        str = Replace(gSettings.xFileName, ".xlsx", "-" & detailName & "-" & gSettings.xFileNum.ToString & ".xlsx", Compare:=CompareMethod.Text)
                     Else
-                        str = Replace(gSettings.xFileName, ".xlsx", "-" & filename & ".xlsx", Compare:=CompareMethod.Text)
+                        str = Replace(gSettings.xFileName, ".xlsx", "-" & detailName & ".xlsx", Compare:=CompareMethod.Text)
                     End If
                     If Not My.Computer.FileSystem.FileExists(str) Then
                         m.CreateExcelFile(str, False, sheetNames, True)
@@ -220,7 +219,7 @@ incrementer:
                                 ' and the replacement drops the sentinel again. For example
                                 ' "A12B12" gives no = "12" and becomes "A12B13". A digit run too
                                 ' long for a Long makes CLng throw.
-                                no = Replace(str & rs, no & rs, CLng(no) + 1)
+                                no = Replace(str & sentinel, no & sentinel, CLng(no) + 1)
 
                                 tB.Text = no
                             End If
@@ -401,7 +400,7 @@ incrementor:
                                     no = no.Insert(0, n)
                                 Next
 
-                                no = Replace(str & rs, no & rs, CLng(no) + 1)
+                                no = Replace(str & sentinel, no & sentinel, CLng(no) + 1)
                                 tB.Text = no
                             End If
                             s.SetCellValue(emptySpot, counter, str)
