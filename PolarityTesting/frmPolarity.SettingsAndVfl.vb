@@ -32,12 +32,11 @@ Partial Public Class frmPolarity
             chkOrganizeByConfig.Checked = Globals.gSettings.eOrganizeByConfig
             cbBeep.Checked = Globals.gSettings.BeepOnFail
             cbForce1.Checked = Globals.gSettings.EnforceHeader
-            Dim _selected = selected
             cmbHeaderConfig.DataSource = Globals.gSettings.listHeaderConfigNames
             ' Setting DataSource can select the first entry and raise SelectedIndexChanged, which
             ' switches the active header config. Assigning the name saved before the reload
             ' switches back to the config the operator had.
-            cmbHeaderConfig.SelectedItem = _selected
+            cmbHeaderConfig.SelectedItem = selected
 
             PopulateCustomConfigsDelete()
             btnConnectionConfig.Enabled = True
@@ -70,8 +69,7 @@ Partial Public Class frmPolarity
             p = New ComPort(port, 57600, "None", 8, "One")
             p.ReadTimeout = 500
             p.Open = True
-            Dim _test As String = p.Query("IDN?")
-            If _test.Contains("PT5") Then res = True
+            If p.Query("IDN?").Contains("PT5") Then res = True
         Catch ex As Exception
             Return False
         Finally
@@ -400,9 +398,9 @@ Partial Public Class frmPolarity
         Timer1.Stop()
         For Each c As Object In flpVFL.Controls
             If TypeOf c Is Button Then
-                Dim if1 As Button = DirectCast(c, Button)
-                if1.BackColor = Color.Transparent
-                if1.UseVisualStyleBackColor = True
+                Dim b As Button = DirectCast(c, Button)
+                b.BackColor = Color.Transparent
+                b.UseVisualStyleBackColor = True
             End If
         Next
 
