@@ -1,5 +1,4 @@
 Imports System.Threading
-Imports CommunicationsLib.SerialBlaster
 Imports System.IO.Ports
 Imports ExcelLib
 Imports CommunicationsLib
@@ -57,7 +56,7 @@ Partial Public Class frmPolarity
     Private Sub dgvResult_RowPostPaint(sender As Object, e As DataGridViewRowPostPaintEventArgs) Handles dgvResult.RowPostPaint
         ' The description list is indexed by row, so it needs an entry for every row shown.
         If customConnectionList.Length > 0 AndAlso cmbCable.SelectedIndex > 2 Then
-            Dim row = CType(sender, DataGridView).GetCellDisplayRectangle(1, e.RowIndex, True)
+            Dim cellBounds = CType(sender, DataGridView).GetCellDisplayRectangle(1, e.RowIndex, True)
             Dim descriptionText = customConnectionList(e.RowIndex)
             Dim rowColor As Color = Color.FromArgb(0, 100, 80)
             ' The brush and font are released after each row's paint.
@@ -66,7 +65,7 @@ Partial Public Class frmPolarity
                 If e.RowIndex < dgvResult.RowCount Then
                     ' The text is right-aligned 20 px inside column 1. For a cell at X 100 that is
                     ' 200 wide, text 60 wide starts at 220 and ends at 280.
-                    e.Graphics.DrawString(descriptionText, textFont, textBrush, row.X + row.Size.Width - 20 - textSize.Width, e.RowBounds.Location.Y)
+                    e.Graphics.DrawString(descriptionText, textFont, textBrush, cellBounds.X + cellBounds.Size.Width - 20 - textSize.Width, e.RowBounds.Location.Y)
                 End If
             End Using
         End If
@@ -81,13 +80,13 @@ Partial Public Class frmPolarity
     End Sub
 
     Private Sub btnBrowseConfig_Click(sender As Object, e As EventArgs) Handles btnBrowseConfig.Click
-        Dim openFileDialogueState As New OpenFileDialog With {
+        Dim dialog As New OpenFileDialog With {
             .Title = "Custom Config File Dialog",
             .Filter = "XML Files (*.xml)|*.xml|All files (*.*)|*.*",
             .FilterIndex = 1
         }
-        If openFileDialogueState.ShowDialog = DialogResult.OK Then
-            gSettings.ConfigFile = openFileDialogueState.FileName
+        If dialog.ShowDialog = DialogResult.OK Then
+            gSettings.ConfigFile = dialog.FileName
             tbCustomConfigLoc.Text = gSettings.ConfigFile
         End If
     End Sub
@@ -181,9 +180,9 @@ Partial Public Class frmPolarity
             scanning = False
 
             btnScanMode.Text = "Scan Mode"
-            For Each obj In gbHeaders.Controls
-                If TypeOf obj Is TextBox Then
-                    CType(obj, TextBox).Enabled = True
+            For Each ctl In gbHeaders.Controls
+                If TypeOf ctl Is TextBox Then
+                    CType(ctl, TextBox).Enabled = True
                     'look through all controls and enable them, they are disabled in scanning mode
                 End If
             Next
@@ -194,9 +193,9 @@ Partial Public Class frmPolarity
             btnScanMode.Text = "Stop Scanning"
             ' Header boxes are disabled during scanning so scanned characters are not typed into
             ' them.
-            For Each obj In gbHeaders.Controls
-                If TypeOf obj Is TextBox Then
-                    CType(obj, TextBox).Enabled = False
+            For Each ctl In gbHeaders.Controls
+                If TypeOf ctl Is TextBox Then
+                    CType(ctl, TextBox).Enabled = False
                     'look through all controls and disable textbox objects
                 End If
             Next
@@ -275,21 +274,21 @@ Partial Public Class frmPolarity
         End If
 
 
-        Dim cfc As CustomField 'current field config
+        Dim field As CustomField
         For i = 0 To 6
-            cfc = gSettings.ActiveHeaderConfig(i)
-            Dim cfdval 'current field data value
+            field = gSettings.ActiveHeaderConfig(i)
+            Dim fieldValue
             Try
                 ' endIndex is exclusive: startIndex 4 and endIndex 10 on "AB12345678901" give
                 ' "345678". A barcode too short for the range, or an end before the start, leaves
                 ' the field empty.
-                cfdval = barcode.Substring(cfc.startIndex, cfc.endIndex - cfc.startIndex)
+                fieldValue = barcode.Substring(field.startIndex, field.endIndex - field.startIndex)
             Catch
-                cfdval = ""
+                fieldValue = ""
             End Try
             ' tbCust1 to tbCust7 must be direct children of gbHeaders, because nested controls are
             ' not searched.
-            CType(gbHeaders.Controls.Find("tbCust" & i + 1, False)(0), TextBox).Text = cfdval
+            CType(gbHeaders.Controls.Find("tbCust" & i + 1, False)(0), TextBox).Text = fieldValue
         Next
 
         If chbScanAutoRun.Checked Then
