@@ -8,8 +8,8 @@ Partial Public Class frmPolarity
 
     Public Sub enableHeaders()
         Dim x As Integer = 0
-        Dim y = 0
-        Dim z = 0
+        Dim boxCount = 0
+        Dim labelCount = 0
 
         Dim labels(6) As Label
         Dim tboxes(6) As TextBox
@@ -19,11 +19,11 @@ Partial Public Class frmPolarity
         For Each tb As Control In gbHeaders.Controls
             If tb.Name.Contains("Cust") Then
                 If TypeOf tb Is TextBox Then
-                    tboxes(y) = CType(tb, TextBox)
-                    y += 1
+                    tboxes(boxCount) = CType(tb, TextBox)
+                    boxCount += 1
                 ElseIf TypeOf tb Is Label Then
-                    labels(z) = CType(tb, Label)
-                    z += 1
+                    labels(labelCount) = CType(tb, Label)
+                    labelCount += 1
                 End If
             End If
         Next
