@@ -52,7 +52,7 @@ Partial Public Class frmPolarity
         End While
     End Sub
 
-    Sub Form1_Update()
+    Sub UpdateForm()
         enableHeaders()
         Globals.gSettings.loadSettings(False)
 
