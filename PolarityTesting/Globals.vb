@@ -24,7 +24,7 @@ Module Globals
     Public maxLasSnglUnit As Integer
     Public reSizing As Boolean
     Public secondaryBGColor As Color = Color.FromArgb(64, 64, 64)
-    Public time As System.Threading.Timer
+    Public scanTimer As System.Threading.Timer
     Public ScanningBarcode As Boolean
     Public connection As String
     Public comLoad As Boolean

@@ -115,14 +115,14 @@ Partial Public Class frmPolarity
 
         If currPanel = "pnlMain" Then
             'BARCODE SCAN RESULT HANDLING (INDEPENDENT OF KEY PRESS EVENT FOR CPU SPEED VARIATIONS)
-            If time Is Nothing Then
+            If scanTimer Is Nothing Then
                 ' Each keystroke restarts one one-shot 75 ms timer. A scan counts as finished only
                 ' after 75 ms with no key, so it does not depend on how fast the scanner types.
                 ' The timer is made once: a Shift key's KeyDown and its letter's both come before
                 ' the first KeyPress, so barcode cannot tell the first key of a scan.
-                time = New Timer(AddressOf HandleScanTimeElapsed, vbNull, 75, Timeout.Infinite)
+                scanTimer = New Timer(AddressOf HandleScanTimeElapsed, vbNull, 75, Timeout.Infinite)
             Else
-                time.Change(75, Timeout.Infinite)
+                scanTimer.Change(75, Timeout.Infinite)
             End If
 
             'Flag to suppress key actions
